@@ -1,7 +1,6 @@
 Namespace OLGAPipeline
 Partial Public Class OLGA
 
-    Private Property mobjOlgaClient As OLGA_Client 'NEU
     ''' <summary>
     ''' Rebuilds the output data table for this unit: one write row for each boundary, source and
     ''' controller value, in a fixed order. It also fills tag_list with every server tag those rows

@@ -411,6 +411,7 @@ ErrHandler:
     Private Enum OLGABoundarySource_enum
         OLGABoundary
         OLGASource
+        OLGABoundarySource = OLGABoundary   'the boundary list, when a choice is passed on
     End Enum
 
     'For the dropdown lists in the profile and Tprend tables
@@ -429,6 +430,33 @@ ErrHandler:
         InputFileLoaded
         SnapNotLoaded
         ServerReady
+        ServerNotConnected = ServerNotStarted
+        ServerRunning = ServerStarted       'connected to a running server
+        olgaConnected = ServerStarted
+        omsSimulationInit = InputFileLoaded 'the server can answer for its model
+    End Enum
+
+    'isConnected holds 0 or 1
+    Private Enum ConnectionState_enum
+        Disconnected
+        Connected
+    End Enum
+
+    Private Enum ControlState_enum
+        Off
+        [On]
+    End Enum
+
+    Private Enum DrillingFluidTypeEnum
+        None
+        OIL
+        WATER
+    End Enum
+
+    Private Enum OLGADrillingFluid_enum
+        None
+        Oil
+        Water
     End Enum
 
     Private Enum ComponentStatus_enum
@@ -438,6 +466,7 @@ ErrHandler:
         NumberMismatch
         OLGANotDefined
         OtherError
+        [Error] = NameMismatch              'worse than this is an error
     End Enum
 
     'PDT Orders for the input pdt

@@ -554,6 +554,72 @@ ErrorHandler:
     End Sub
 
     ''' <summary>
+    ''' Reads the input file line by line into mKeywordData: one entry for each keyword line, its
+    ''' continuation lines (ending in a backslash) joined, comments (after "!") and lines that do
+    ''' not start with a keyword skipped, and its key inputs split by NextKeyData. Then the network
+    ''' components fill the name lists, and the drilling fluid, well, heat transfer and
+    ''' compositional settings are updated from it.
+    ''' </summary>
+    Private Sub NewParse_OLGA_Input_File()
+
+        On Error GoTo ErrorHandler
+
+        Dim fFS As New Scripting.FileSystemObject
+        Dim fTextStream As Scripting.TextStream
+        Dim strLine As String
+        Dim strKeyword As String
+        Dim intKeywordCount As Integer = 0
+        Dim intKeyCount As Integer
+        Dim index As Short
+        Dim i As Integer
+
+        ReDim mKeywordData(-1)
+        For Each lstNames As List(Of String) In {source_list, pig_list, boundary_list, position_list, flowpath_list, controller_list}
+            lstNames.Clear()
+        Next
+
+        fTextStream = fFS.GetFile(mitvOlgaModelPath.Value & "\" & mitvOlgaInputFile.Value).OpenAsTextStream(Scripting.IOMode.ForReading, Scripting.Tristate.TristateUseDefault)
+        While Not fTextStream.AtEndOfStream
+            strLine = fTextStream.ReadLine
+            If InStr(strLine, "!") > 0 Then strLine = Left(strLine, InStr(strLine, "!") - 1)
+            strLine = Trim(strLine)
+            While Right(strLine, 1) = "\" And Not fTextStream.AtEndOfStream
+                strLine = Left(strLine, Len(strLine) - 1) & " " & Trim(fTextStream.ReadLine)
+            End While
+
+            strKeyword = Split(strLine, " ")(0)
+            If strKeyword Like "[A-Z]*" And strKeyword = UCase(strKeyword) Then
+                ReDim Preserve mKeywordData(intKeywordCount)
+                mKeywordData(intKeywordCount).Keyword = strKeyword
+                index = Len(strKeyword) + 1
+                intKeyCount = 0
+                Do
+                    ReDim Preserve mKeywordData(intKeywordCount).KeyInputs(intKeyCount)
+                    mKeywordData(intKeywordCount).KeyInputs(intKeyCount) = NextKeyData(strLine, index)
+                    intKeyCount = intKeyCount + 1
+                Loop While index <= Len(strLine)
+                intKeywordCount = intKeywordCount + 1
+            End If
+        End While
+
+        i = 0
+        While i <= UBound(mKeywordData)
+            If mKeywordData(i).Keyword = "NETWORKCOMPONENT" Then ParseNetworkComponent(i)
+            i = i + 1
+        End While
+
+        UpdateDrillingFluidSourceMatrix()
+        UpdateWellMatrix()
+        UpdateHEATTRANSFERMatrix()
+        UpdateCompositionalSetting()
+
+        Exit Sub
+
+ErrorHandler:
+        ReportError("METHOD -- NewParse_OLGA_Input_File: " & Err.Description)
+    End Sub
+
+    ''' <summary>
     ''' i is ByRef. On return it points at the ENDNETWORKCOMPONENT line so the caller can carry on
     ''' from there. If no end line is found, i is left unchanged and the scan runs to the last
     ''' keyword line.

@@ -40,6 +40,8 @@ Partial Public Class OLGA
             Dim p As New Process
             p.StartInfo = psi
             p.Start()
+            mlngPID = p.Id
+            glngPIDs.Add(mlngPID)
             ' This blocks the calling thread for the full wait. The status below is set after the
             ' wait without checking that the server answered.
             Thread.Sleep(5000)            'we need a bit of time to startup. We therefore wait 5 seconds. 11 seconds is a good time to check on slower machines, if required
@@ -49,6 +51,14 @@ Partial Public Class OLGA
 
         End If
 
+    End Sub
+    'Ends the servers that StartServer launched and that still run
+    Private Sub RemoveAllPIDs()
+        On Error Resume Next
+        For Each lngPID As Integer In glngPIDs
+            Process.GetProcessById(lngPID).Kill()
+        Next
+        glngPIDs.Clear()
     End Sub
     ''' <summary>
     ''' Returns True when a line has keyword1 = variableName1. When keyword2 is given, that line or

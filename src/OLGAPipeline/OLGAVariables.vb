@@ -53,6 +53,8 @@ Module OLGAVariables
     ''' process.
     ''' </summary>
     Public gintRefCount As Short
+    'servers started by any instance (StartServer), ended by RemoveAllPIDs
+    Public glngPIDs As New List(Of Integer)
     ''' <summary>
     ''' Unlike the constants above, this is a writable public field. It starts at OlgaVer405Enum (1)
     ''' and any code in the process can change it at run time.
@@ -733,6 +735,66 @@ Module OLGAVariables
         ovMFAMUD = 13575 ' O Drilling OLE: MFAMUD 	 	Verified
         ovGTWMUD = 13600 ' O Drilling OLE: GTWMUD 	kg/s 	Verified
         ovMFWMUD = 13625 ' O Drilling OLE: MFWMUD 	 	Verified
+
+        'Old-version names, read by FixUpTheEnums: each stands for the variable its old code named
+        ssStepSize = ovNINTGR
+        ssPRESSURES = ovPTSOUR
+        ssFLOWS = ovGTSOUR
+        ssTemperatureS = ovTMSOUR
+        ssWaterFractionS = ovWATC
+        bsQtotal = ovQT
+        bsQvolG = ovQG
+        bsQmassG = ovGG
+        bsQvolL = ovQL
+        bsQmassL = ovGL
+        bsQvolLc = ovQLT
+        bsQmassLc = ovGLT
+        bsQvolWc = ovQLWT
+        bsQmassWc = ovGLWT
+        bsQvolO = ovQLHL
+        bsQmassO = ovGLHL
+        bsSteptoEquil = ovNINTGR
+        bsStepSize = ovNINTGR
+        teTIn = ovTM
+        teTracerRateIn = ovGD
+        teQtracer = ovQD
+        teSumQTracer = ovRMTOT
+        PDropTubeMain = ovDPZ
+        PDropTotal = ovDPTO
+        VelocitiesTubeMain = ovUL
+        PDropPressureReg = ovPVALVE
+        FlowsTotalMass = ovGT
+        FlowsTotalVol = ovQM
+        satLevel = ovLIQLV
+        satPDrop = ovDPSL
+        satQG = ovGASOUT
+        satQO = ovOILOUT
+        satQW = ovWATOUT
+        satQOVER = ovLIQOUT
+        satPrim = ovOILLV
+        satTime2Equil = ovNINTGR
+        satStepSize = ovNINTGR
+        satVelocities = ovUG
+        pimF1IN = ovALGL
+        pimF2IN = ovALGR
+        pimF3IN = ovAPLUG
+        pimPosition = ovZZPIG
+        pimNominalVelocity = ovUPIG
+        pimV2 = ovUSL
+        pimP1 = ovPTJF
+        pimP2 = ovPTJT
+        pimLevel1 = ovHOL
+        pimRemainingDistance = ovZHYDR
+        pimAccumDistance = ovZTSL
+        pimTotalPipeLeft = ovZSFEXP
+        pimTotalToPigMain = ovZSTEXP
+        giuserval = ovUVALUE
+        gsutstate = ovCHECK
+        gioValue = ovVALVAR
+        CtrlVar = ovCONTR
+        CtrlSendVar = ovPMCAS
+        CtrlSend2Var = ovVALVOP
+        CtrlSetpVar = ovSETPOINT
     End Enum
 
 #Disable Warning ' Reason: This structure need to be kept intact
