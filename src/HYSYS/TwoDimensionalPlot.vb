@@ -30,7 +30,7 @@ Public Interface TwoDimensionalPlot
     Sub SetDataSetYData(<[In]()> ByVal index As Integer, <[In](), MarshalAs(UnmanagedType.Struct)> ByVal data As Object)
 
     <DispId(1610743815)> _
-    Sub SetDataSetColour(<[In]()> ByVal index As Integer, <[In]()> ByVal colour As Integer)
+    Sub SetDataSetColour(<[In]()> ByVal index As Integer, <[In](), MarshalAs(UnmanagedType.Struct)> ByVal colour As Object)
 
     <DispId(1610743816)> _
     Sub DestroyAllDataSets()
