@@ -266,10 +266,11 @@ ErrHand:
             ' coming step as standalone and copies its outputs back. That handler clears the flag.
             If InitializeSystem(JunkControllerReductions) = False Then Exit Sub
 
-            'Step To The end of the simulation
-            Time = mirvOlgaEndTime.Value
+            'Step To The end of the simulation: StepOLGA moves the clock by the time left
+            Time = mirvOlgaEndTime.Value - mirvOlgaSimTime.Value
             JunkControllerReductions = False
             StepOLGA(Time, JunkControllerReductions)
+            WaitForOLGAToCompleteIntegration()
 
             Exit Sub
 

@@ -35,8 +35,8 @@ Partial Public Class OLGA
         ' Pass 1 works on the trend lists (TR) and pass 2 on the profile lists (PR). Both passes
         ' use the same mapping below.
         For intCountEnum1 = 1 To 2
-            Dim aryCurrentScalarSel As Object()
-            Dim aryCurrentScalarType As Object()
+            Dim aryCurrentScalarSel As Double()
+            Dim aryCurrentScalarType As Double()
 
             If intCountEnum1 = 1 Then
                 aryCurrentScalarSel = Me.mirfvTRVarEnums.Values

@@ -630,6 +630,11 @@ ErrHandler:
             Change_WELLInputs()
         End If
 
+        If mboolHeatTransferInputChanged Then
+            mboolHeatTransferInputChanged = False
+            Change_HEATTRANSFER_TAMBIENTs()
+        End If
+
         If mboolLoggingStateChanged Then
             mboolLoggingStateChanged = False
         End If

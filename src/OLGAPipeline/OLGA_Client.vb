@@ -572,6 +572,7 @@ Friend Class OLGA_Client
 
         If (opc_object.getServerState() <> ServerState.Running) Then
             OlgaSimulateTime = False
+            RaiseEvent OLGAServerDisconnected()
             MessageBox.Show("Server is Not Running")
             Throw New System.Exception("An exception has occurred.")
         End If
@@ -585,6 +586,7 @@ Friend Class OLGA_Client
                 isWaiting = False
                 OlgaSimulateTime = True
                 GetServerData(OutputTableData)
+                RaiseEvent FinishRunOlga()
             ElseIf (Environment.TickCount - PollTime) > (timerperiod * 1000) Then
                 isWaiting = False
                 OlgaSimulateTime = False
@@ -744,6 +746,7 @@ Friend Class OLGA_Client
                 list_tag(start_tag).Value = True
                 opc_object.SetTagValue(list_tag(start_tag))
                 GlobalTime = 0
+                RaiseEvent OLGAServerDisconnected()
                 Return True
             End If
         Next

@@ -100,13 +100,13 @@ Public Class HostDataTable
         Return objRow
     End Function
 
-    'the variables hold the host's units (C, kPa, kg/h, kgmole/h, s): a table unit is converted
+    'the variables hold the host's units (C, kPa, kg/s, kgmole/s, s): a table unit is converted
     'as internal = value * scale + offset
     Private Shared Function Scale(ByVal objUnit As Object, ByRef dblOffset As Double) As Double
         dblOffset = 0
         Select Case If(IsNothing(objUnit) OrElse TypeOf objUnit Is Reflection.Missing, "", CStr(objUnit)).ToLower()
-            Case "kg/s"
-                Return 3600
+            Case "kg/h"
+                Return 1 / 3600
             Case "bar", "bara"
                 Return 100
             Case "bar_g"
@@ -309,7 +309,8 @@ Public Class HostContainer
     Implements ExtnUnitOperationContainer, ExtnDynUnitOpContainer
     Public Property name() As String Implements ExtnUnitOperationContainer.name
     Public [Case] As HostCase
-    Public Variables As New Dictionary(Of String, Object)
+    Public Variables As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
+    Public Names As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
     Public Plots As New Dictionary(Of String, HostPlot)
     Public Output As IO.TextWriter
 
@@ -320,6 +321,7 @@ Public Class HostContainer
         For Each strLine As String In IO.File.ReadAllLines(strDefinitions)
             If strLine.StartsWith("#") OrElse strLine.Trim() = "" Then Continue For
             Dim strParts() As String = strLine.Split(" "c)
+            Names(strParts(0)) = strParts(0)
             Select Case strParts(1)
                 Case "real"
                     Variables(strParts(0)) = New HostRealVariable
@@ -352,7 +354,7 @@ Public Class HostContainer
     'an unknown name fails as the host fails
     Public Function FindVariable(ByVal name As String) As InternalVariableWrapper Implements ExtnUnitOperationContainer.FindVariable
         If Not Variables.ContainsKey(name) Then Throw New ArgumentException("Variable not found: " & name)
-        Return New HostWrapper With {.Tag = name, .Variable = Variables(name)}
+        Return New HostWrapper With {.Tag = Names(name), .Variable = Variables(name)}
     End Function
 
     Public Sub Trace(ByVal text As String, ByVal flag As Boolean) Implements ExtnUnitOperationContainer.Trace

@@ -153,8 +153,10 @@ Public Class HostSession
             strName = strTarget.Substring(0, strTarget.IndexOf("["c))
             intAt = Array.ConvertAll(strTarget.Substring(strName.Length + 1).TrimEnd("]"c).Split(","c), Function(s) CInt(s))
         End If
-        Dim objVar As Object = Container.FindVariable(strName).Variable
-        Dim objWrapper As New HostWrapper With {.Tag = strName, .Variable = objVar, .NewStringValue = strValue, .Index1 = If(intAt Is Nothing, 0, intAt(0))}
+        Dim objWrapper As HostWrapper = Container.FindVariable(strName)
+        Dim objVar As Object = objWrapper.Variable
+        objWrapper.NewStringValue = strValue
+        objWrapper.Index1 = If(intAt Is Nothing, 0, intAt(0))
         Dim objNew As Object = strValue
         If TypeOf objVar Is HostObjectFlexVariable OrElse TypeOf objVar Is HostObjectVariable Then
             If Not Streams.ContainsKey(strValue) Then Throw New ArgumentException("No stream " & strValue)
@@ -186,10 +188,12 @@ Public Class HostSession
         Unit.VariableChanged(objWrapper)
     End Sub
 
-    'a stream taken off a list: the list shrinks, and the extension is told with no new object
+    'a stream taken off a list: the list closes up to its attached streams, and the extension is
+    'told with no new object
     Private Sub Detach(ByVal strName As String, ByVal intAt As Integer)
-        Dim objVar As Object = Container.FindVariable(strName).Variable
-        Dim objWrapper As New HostWrapper With {.Tag = strName, .Variable = objVar, .Index1 = intAt}
+        Dim objWrapper As HostWrapper = Container.FindVariable(strName)
+        Dim objVar As Object = objWrapper.Variable
+        objWrapper.Index1 = intAt
         If Not Unit.VariableChanging(objWrapper) Then
             Output.WriteLine("refused: detach " & strName)
             Exit Sub
@@ -199,6 +203,7 @@ Public Class HostSession
         Else
             Dim lstObjects As New List(Of Object)(CType(objVar.Objects, Object()))
             lstObjects.RemoveAt(intAt)
+            lstObjects.RemoveAll(Function(o) o Is Nothing)
             objVar.Objects = lstObjects.ToArray()
         End If
         Unit.VariableChanged(objWrapper)

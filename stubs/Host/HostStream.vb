@@ -52,7 +52,7 @@ Public Class HostFluidPackage
     End Property
 End Class
 
-'Temperature in C, pressure in kPa, molar flow in kgmole/h, mass flow in kg/h; the molar enthalpy
+'Temperature in C, pressure in kPa, molar flow in kgmole/s, mass flow in kg/s; the molar enthalpy
 'is a plain 100 kJ/kgmole for each degree C
 Public Class HostFluid
     Implements Fluid
@@ -371,7 +371,7 @@ Public Class HostStream
         End Get
     End Property
 
-    'standard gas flow in STD_m3/h: 23.645 m3 for each kgmole of gas
+    'standard gas flow in STD_m3/s: 23.645 m3 for each kgmole of gas
     Public ReadOnly Property StdGasFlow() As RealVariable Implements ProcessStream.StdGasFlow
         Get
             Return New HostRealVariable(Function() Fluid.PhasePart(PhaseType_enum.ptVapourPhase).MolarFlowValue * 23.645, Nothing)
@@ -473,7 +473,7 @@ Public Class HostStream
     End Sub
 
     Public Overrides Function ToString() As String
-        Return String.Format(Globalization.CultureInfo.InvariantCulture, "{0}: T={1:0.###} C, P={2:0.###} kPa, mass flow={3:0.###} kg/h, molar flow={4:0.###} kgmole/h, x=[{5}]", name, Fluid.T, Fluid.P, MassFlowValue, Fluid.MolarFlowValue, String.Join(" ", Array.ConvertAll(Fluid.X(), Function(d) d.ToString("0.####", Globalization.CultureInfo.InvariantCulture))))
+        Return String.Format(Globalization.CultureInfo.InvariantCulture, "{0}: T={1:0.###} C, P={2:0.###} kPa, mass flow={3:0.####} kg/s, molar flow={4:0.####} kgmole/s, x=[{5}]", name, Fluid.T, Fluid.P, MassFlowValue, Fluid.MolarFlowValue, String.Join(" ", Array.ConvertAll(Fluid.X(), Function(d) d.ToString("0.####", Globalization.CultureInfo.InvariantCulture))))
     End Function
 End Class
 
