@@ -605,6 +605,7 @@ Friend Class OLGA_Client
     Public Function SetupDerivatives(ByRef DerivativeName() As String, ByRef Size As Integer) As Boolean
         If (opc_object.getServerState() <> ServerState.Running) Then
             SetupDerivatives = False
+            RaiseEvent OLGAServerDisconnected()
             MessageBox.Show("Server is Not Running")
             Throw New System.Exception("An exception has occurred.")
         End If
