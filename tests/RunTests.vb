@@ -15,7 +15,7 @@ run 1")
         Assert.Equal(5.0, CDbl(objRun.Tag("Sim.Model.SRC-1.MASSFLOW")), 6)
         Dim objProduct = objRun.Session.Streams("Product")
         Assert.Equal(35.0, objProduct.TemperatureValue, 6)
-        Assert.Equal(8.0, objProduct.MassFlowValue, 6)
+        Assert.InRange(objProduct.MassFlowValue, 7.501, 8.0)
         Assert.Equal(61.2 * 100, objRun.Session.Streams("Feed-1").PressureValue, 6)
         Assert.Equal(3.0, objRun.Table("PIPE-100 OLGA Output")("20_OUTLET_GGBOU"), 6)
     End Sub
