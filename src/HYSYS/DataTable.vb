@@ -5,11 +5,8 @@ Imports System.Runtime.InteropServices
 
 Namespace HYSYS
 <System.Runtime.InteropServices.ComImport(), _
- System.Reflection.DefaultMember("name"),  System.Runtime.InteropServices.Guid("5E79214B-4B33-5044-AB18-81ACDAD1A551"),  System.Runtime.InteropServices.TypeIdentifier()> _
+ System.Runtime.InteropServices.Guid("5E79214B-4B33-5044-AB18-81ACDAD1A551"),  System.Runtime.InteropServices.TypeIdentifier()> _
 Public Interface DataTable
-
-    <DispId(0)> _
-    Property name() As <MarshalAs(UnmanagedType.BStr)> String
 
     <DispId(1610743808)> _
     ReadOnly Property VarDefinitions() As <MarshalAs(UnmanagedType.Interface)> VarDefinitions
@@ -21,10 +18,10 @@ Public Interface DataTable
     Sub EndTransfer()
 
     <DispId(1610743811)> _
-    Property ReadTags() As <MarshalAs(UnmanagedType.Struct)> Object
+    ReadOnly Property ReadTags() As <MarshalAs(UnmanagedType.Struct)> Object
 
     <DispId(1610743812)> _
-    Property WriteTags() As <MarshalAs(UnmanagedType.Struct)> Object
+    ReadOnly Property WriteTags() As <MarshalAs(UnmanagedType.Struct)> Object
 
     <DispId(1610743813)> _
     Function GetValues(<[In](), MarshalAs(UnmanagedType.Struct)> ByVal tags As Object, <[In](), MarshalAs(UnmanagedType.Struct)> ByVal units As Object) As <MarshalAs(UnmanagedType.Struct)> Object

@@ -68,7 +68,5 @@ Public Interface ProcessStream
     <DispId(1610743826)> _
     ReadOnly Property TaggedName() As <MarshalAs(UnmanagedType.BStr)> String
 
-    <DispId(1610743827)> _
-    ReadOnly Property BackDoor() As <MarshalAs(UnmanagedType.Interface)> BackDoor
 End Interface
 End Namespace

@@ -14,8 +14,6 @@ Public Interface RealVariable
     <DispId(1610743808)> _
     Sub SetValue(<[In]()> ByVal val As Double, <[In](), MarshalAs(UnmanagedType.Struct)> Optional ByVal unit As Object = Nothing)
 
-    <DispId(1610743809)> _
-    Function GetValue(<[In](), MarshalAs(UnmanagedType.Struct)> Optional ByVal unit As Object = Nothing) As Double
 
     <DispId(1610743810)> _
     ReadOnly Property State() As VariableStatus_enum

@@ -59,7 +59,7 @@ End Class
 
 Public Class HostDataTable
     Implements DataTable
-    Public Property name() As String Implements DataTable.name
+    Public Property name() As String
     Public Definitions As New HostVarDefinitions
 
     Public ReadOnly Property VarDefinitions() As VarDefinitions Implements DataTable.VarDefinitions
@@ -78,20 +78,16 @@ Public Class HostDataTable
         Return Definitions.Rows.FindAll(Function(r) CInt(r(4)) = enumMode).ConvertAll(Function(r) CStr(r(2))).ToArray()
     End Function
 
-    Public Property ReadTags() As Object Implements DataTable.ReadTags
+    Public ReadOnly Property ReadTags() As Object Implements DataTable.ReadTags
         Get
             Return TagsOf(DataTableAccessMode_enum.dtam_Read)
         End Get
-        Set(ByVal value As Object)
-        End Set
     End Property
 
-    Public Property WriteTags() As Object Implements DataTable.WriteTags
+    Public ReadOnly Property WriteTags() As Object Implements DataTable.WriteTags
         Get
             Return TagsOf(DataTableAccessMode_enum.dtam_Write)
         End Get
-        Set(ByVal value As Object)
-        End Set
     End Property
 
     Private Function Row(ByVal strTag As String) As Object()
@@ -168,12 +164,25 @@ Public Class HostDataTables
     End Function
 End Class
 
-'A controller (TypeName fbcontrolop, OP in %) or valve (valveop, ActuatorPosition in %)
+'A controller (TypeName fbcontrolop, OP in %) or valve (valveop, ActuatorPosition in %); its back
+'door opens its view
 Public Class HostOperation
+    Implements BackDoor
     Public Property name() As String
     Public Property TypeName() As String
     Public Property OP() As New HostRealVariable
     Public Property ActuatorPosition() As New HostRealVariable
+    Public Output As IO.TextWriter
+
+    Public ReadOnly Property Item(ByVal moniker As String) As Object Implements BackDoor.Item
+        Get
+            Return Nothing
+        End Get
+    End Property
+
+    Public Sub SendBackDoorMessage(ByVal message As String) Implements BackDoor.SendBackDoorMessage
+        Output.WriteLine("view of " & name & " opened")
+    End Sub
 End Class
 
 Public Class HostOperations

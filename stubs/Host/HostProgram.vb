@@ -64,7 +64,7 @@ Public Class HostSession
                 Streams(strWords(1)) = objStream
             Case "controller", "valve"
                 '   controller NAME OP / valve NAME POSITION
-                Dim objOp As New HostOperation With {.name = strWords(1), .TypeName = If(strWords(0) = "controller", "fbcontrolop", "valveop")}
+                Dim objOp As New HostOperation With {.name = strWords(1), .TypeName = If(strWords(0) = "controller", "fbcontrolop", "valveop"), .Output = Output}
                 objOp.OP.Value = Num(strWords(2))
                 objOp.ActuatorPosition.Value = Num(strWords(2))
                 [Case].Main.OperationList.List.Add(objOp)

@@ -446,12 +446,6 @@ Public Class HostStream
         End Get
     End Property
 
-    Public ReadOnly Property BackDoor() As BackDoor Implements ProcessStream.BackDoor
-        Get
-            Return Me
-        End Get
-    End Property
-
     ':Boolean.520 pressure specified, :Boolean.521 flow specified, :Index.528 the flow specified is the mass flow
     Public ReadOnly Property Item(ByVal moniker As String) As Object Implements BackDoor.Item
         Get
@@ -469,7 +463,6 @@ Public Class HostStream
     End Property
 
     Public Sub SendBackDoorMessage(ByVal message As String) Implements BackDoor.SendBackDoorMessage
-        Console.WriteLine("view of " & name & " opened")
     End Sub
 
     Public Overrides Function ToString() As String

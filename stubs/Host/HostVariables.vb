@@ -33,10 +33,6 @@ Public Class HostRealVariable
         Value = val
     End Sub
 
-    Public Function GetValue(Optional ByVal unit As Object = Nothing) As Double Implements RealVariable.GetValue
-        Return Value
-    End Function
-
     Public ReadOnly Property State() As VariableStatus_enum Implements RealVariable.State
         Get
             Return If(Value = EmptyValue_enum.HEmpty, VariableStatus_enum.vsDefaultedValue, VariableStatus_enum.vsSpecified)
