@@ -54,11 +54,12 @@ End Class
 'Flex variables: SetBounds(n) gives n elements, SetBounds(n, m) gives Values(m - 1, n - 1)
 Public MustInherit Class HostFlexVariable
     Protected mobjValues As Array
+    Protected ElementType As Type
+    Protected EmptyElement As Object
 
-    Protected MustOverride ReadOnly Property ElementType() As Type
-    Protected MustOverride ReadOnly Property EmptyElement() As Object
-
-    Public Sub New()
+    Public Sub New(ByVal objType As Type, ByVal objEmpty As Object)
+        ElementType = objType
+        EmptyElement = objEmpty
         mobjValues = Array.CreateInstance(ElementType, 0)
     End Sub
 
@@ -69,7 +70,6 @@ Public MustInherit Class HostFlexVariable
         Else
             objNew = Array.CreateInstance(ElementType, Math.Max(0, CInt(objBound1)))
         End If
-        Dim lstIndex As New List(Of Integer())
         ForEachIndex(objNew, Sub(intAt() As Integer)
                                  objNew.SetValue(EmptyElement, intAt)
                                  If objNew.Rank = mobjValues.Rank AndAlso Inside(mobjValues, intAt) Then objNew.SetValue(mobjValues.GetValue(intAt), intAt)
@@ -135,17 +135,9 @@ Public Class HostRealFlexVariable
     Inherits HostFlexVariable
     Implements InternalRealFlexVariable, RealFlexVariable
 
-    Protected Overrides ReadOnly Property ElementType() As Type
-        Get
-            Return GetType(Double)
-        End Get
-    End Property
-
-    Protected Overrides ReadOnly Property EmptyElement() As Object
-        Get
-            Return CDbl(EmptyValue_enum.HEmpty)
-        End Get
-    End Property
+    Public Sub New()
+        MyBase.New(GetType(Double), CDbl(EmptyValue_enum.HEmpty))
+    End Sub
 
     Protected Overrides Function Convert(ByVal objValue As Object) As Object
         Return CDbl(objValue)
@@ -204,17 +196,9 @@ Public Class HostTextFlexVariable
     Inherits HostFlexVariable
     Implements InternalTextFlexVariable
 
-    Protected Overrides ReadOnly Property ElementType() As Type
-        Get
-            Return GetType(String)
-        End Get
-    End Property
-
-    Protected Overrides ReadOnly Property EmptyElement() As Object
-        Get
-            Return ""
-        End Get
-    End Property
+    Public Sub New()
+        MyBase.New(GetType(String), "")
+    End Sub
 
     Protected Overrides Function Convert(ByVal objValue As Object) As Object
         Return CStr(objValue)
@@ -238,17 +222,9 @@ Public Class HostObjectFlexVariable
     Inherits HostFlexVariable
     Implements InternalObjectFlexVariable
 
-    Protected Overrides ReadOnly Property ElementType() As Type
-        Get
-            Return GetType(Object)
-        End Get
-    End Property
-
-    Protected Overrides ReadOnly Property EmptyElement() As Object
-        Get
-            Return Nothing
-        End Get
-    End Property
+    Public Sub New()
+        MyBase.New(GetType(Object), Nothing)
+    End Sub
 
     Public Property Objects() As Object Implements InternalObjectFlexVariable.Objects
         Get
