@@ -76,6 +76,7 @@ set InputFile other/model2.genkey
 set SnapshotFile snap1.snp
 set olgaHost otherhost
 press msgSelectOlgaExe")
+        Environment.SetEnvironmentVariable("OLGA_SERVERPATH", Nothing)
         Assert.Equal("model2.genkey other snap1.snp c:\pipe\bin\server.exe", String.Join(" ", {"InputFile", "olgaModelPath", "SnapshotFile", "olgaExe"}.Select(Function(s) objRun.Show(s))))
         Assert.Contains("trace: METHOD -- VariableChanged", objRun.Output)
     End Sub
