@@ -91,7 +91,15 @@ set enumProfileVars[0] 10550
 set ProfileEnable[0] 1
 plot ProfilePlot")
         Assert.Contains("ProfileData x = [500, 1500, 2500, 3500, 4500] y = [40, 37, 35, 33, 31.5]", objRun.Output)
-        objRun.Run("set enumProfileVars[0] 12350")
+        objRun.Run("press msgAddProfile
+set ProfileIndex 1
+set ProfileBranches[1] PIPE-A
+set enumProfileVars[1] 8050
+set ProfileEnable[1] 1
+plot ProfilePlot")
+        Assert.Equal("[0, 1]", objRun.Show("ProfileEnable"))
+        Assert.Contains("y = [61, 58, 55, 52.5, 50.5]", objRun.Output)
+        objRun.Run("set enumProfileVars[1] 12350")
         Assert.Contains("Please Expose the Profile: PIPE-A.VOL", objRun.Output)
     End Sub
 
