@@ -75,10 +75,14 @@ run 1")
 
     <Fact>
     Public Sub CheckedTrendVariablesTakeTheServersValues()
-        Dim objRun As New Script(Script.Connected)
+        Dim objRun As New Script(Script.Mapped)
         Dim intAt As Integer = objRun.Show("TrendVariables").Trim("["c, "]"c).Split({", "}, StringSplitOptions.None).ToList().IndexOf("OUTLET.PTBOU")
         objRun.Run("set ActiveTrendVariables[" & intAt & "] 1")
         Assert.Equal(50.5, CDbl(objRun.Show("TrendValues").Trim("["c, "]"c).Split({", "}, StringSplitOptions.None)(intAt)))
+        objRun.Run("set TrendFrequency 1
+serverset $SERVER Sim.Model.OUTLET.PTBOU 52.5
+run 3")
+        Assert.Equal(52.5, CDbl(objRun.Show("TrendValues").Trim("["c, "]"c).Split({", "}, StringSplitOptions.None)(intAt)))
         objRun.Run("press AddTrend")
         Assert.Contains("view opened: PositionsView", objRun.Output)
     End Sub
