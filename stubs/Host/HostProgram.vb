@@ -295,10 +295,10 @@ Public Class HostSession
     Private Function Value(ByVal objVar As Object, ByVal strText As String) As Object
         If TypeOf objVar Is HostRealVariable OrElse TypeOf objVar Is HostRealFlexVariable Then Return Num(strText)
         If TypeOf objVar Is HostObjectVariable OrElse TypeOf objVar Is HostObjectFlexVariable Then Return If(Streams.ContainsKey(strText), Streams(strText), Nothing)
-        Return Text2(strText)
+        Return Unescaped(strText)
     End Function
 
-    Private Shared Function Text2(ByVal strText As String) As String
+    Private Shared Function Unescaped(ByVal strText As String) As String
         Dim sb As New Text.StringBuilder
         Dim i As Integer = 0
         While i < strText.Length
@@ -322,19 +322,12 @@ Public Class HostSession
                 Dim objFlex As HostFlexVariable = objVar
                 Dim intDims() As Integer = Array.ConvertAll(strParts(1).Split("x"c), Function(s) CInt(s))
                 If intDims.Length = 2 Then objFlex.Resize(intDims(1), intDims(0)) Else objFlex.Resize(intDims(0))
+                'the values stand in the order they were saved in, last index fastest
                 Dim intItem As Integer = 2
-                Dim objData As Array = objFlex.Data
-                For i As Integer = 0 To If(intDims.Length = 2, intDims(0), intDims(0)) - 1
-                    If intDims.Length = 2 Then
-                        For j As Integer = 0 To intDims(1) - 1
-                            objFlex.SetItem({i, j}, Value(objVar, strParts(intItem)))
-                            intItem += 1
-                        Next
-                    Else
-                        objFlex.SetItem({i}, Value(objVar, strParts(intItem)))
-                        intItem += 1
-                    End If
-                Next
+                HostFlexVariable.ForEachIndex(objFlex.Data, Sub(intAt() As Integer)
+                                                                objFlex.SetItem(intAt, Value(objVar, strParts(intItem)))
+                                                                intItem += 1
+                                                            End Sub)
             ElseIf TypeOf objVar Is HostObjectVariable Then
                 objVar.Object = Value(objVar, strParts(2))
             Else

@@ -84,7 +84,7 @@ Public MustInherit Class HostFlexVariable
         Return True
     End Function
 
-    Protected Shared Sub ForEachIndex(ByVal objArray As Array, ByVal actDo As Action(Of Integer()))
+    Public Shared Sub ForEachIndex(ByVal objArray As Array, ByVal actDo As Action(Of Integer()))
         If objArray.Rank = 1 Then
             For i As Integer = 0 To objArray.GetUpperBound(0)
                 actDo(New Integer() {i})
