@@ -83,8 +83,11 @@ run 1")
 serverset $SERVER Sim.Model.OUTLET.PTBOU 52.5
 run 3")
         Assert.Equal(52.5, CDbl(objRun.Show("TrendValues").Trim("["c, "]"c).Split({", "}, StringSplitOptions.None)(intAt)))
-        objRun.Run("press AddTrend")
+        objRun.Run("press AddTrend
+set SelectedPosition 0
+press msgPositionsViewClose")
         Assert.Contains("view opened: PositionsView", objRun.Output)
+        Assert.Equal("[POS-1]", objRun.Show("TrendPositions"))
     End Sub
 
     <Fact>

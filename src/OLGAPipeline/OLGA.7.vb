@@ -395,6 +395,10 @@ ERRHANDLER:
         mitfvBranchNames.SetBounds(UBound(strs) + 1)
         mitfvBranchNames.Values = strs
 
+        ' position names of the model's POSITION lines
+        mitfvTRPositionNames.SetBounds(position_list.Count)
+        mitfvTRPositionNames.Values = position_list.ToArray
+
         Exit Sub
         '--------------------------------------------------------------------------------------------------
 ERRHANDLER:
