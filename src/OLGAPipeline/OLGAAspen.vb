@@ -97,7 +97,7 @@ Partial Public Class OLGA
                 'HYSYS doesn't set the P flows as we give P and flows to that outlet stream
                 If mirfvOutletSourceCB.Values(Wrapper.Index1) = 1 Then
                     'Set the P-F specs on OLGA
-                    mirfvOutletFlowSwitch.Values(Wrapper.Index1) = 0 'Making the flow switch 0 means that flow is coming from Hysys
+                    mirfvOutletFlowSwitch.Variables(Wrapper.Index1).Value = 0 'Making the flow switch 0 means that flow is coming from Hysys
                 End If
 
             Case "PlugLABELs"
