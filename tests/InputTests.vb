@@ -29,7 +29,7 @@ set WellResevoirPRESSUREs[0] 210")
 set PlugLABELs[0] PIG-1
 set PlugCheckBoxes[0] 1
 run 1")
-        Assert.Contains("METHOD -- VariableChanged", objRun.Output)
+        Assert.Contains("box: : PIG-9 Does not Exists -> OK", objRun.Output)
         Assert.Equal("[PIG-1, ]", objRun.Show("PlugLABELs"))
         Assert.Equal(True, objRun.Tag("Sim.Model.PIG-1.LAUNCH"))
     End Sub

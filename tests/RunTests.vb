@@ -69,8 +69,17 @@ run 1")
 
     <Fact>
     Public Sub ClosingAsksAboutTheSnapshotFirst()
-        Dim objRun As New Script(Script.Connected & "press CloseConnectionMessage")
-        Assert.Contains("METHOD -- CloseTheConnection", objRun.Output)
+        Dim objRun As New Script(Script.Connected & "answer no
+press CloseConnectionMessage")
+        Assert.Contains("Would you like to save an OLGA snapshot file?", objRun.Output)
+        Assert.Equal("0", objRun.Show("isConnected"))
+        Assert.Empty(Directory.GetFiles(objRun.Folder, "*.snp"))
+        objRun.Run("server $SERVER model.tags
+press OpenConnectionMessage
+answer yes
+press CloseConnectionMessage")
+        Assert.Equal("0", objRun.Show("isConnected"))
+        Assert.True(File.Exists(Path.Combine(objRun.Folder, objRun.Show("SnapshotFile"))))
     End Sub
 
     <Fact>

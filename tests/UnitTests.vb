@@ -21,14 +21,12 @@ Public Class UnitTests
 attach Inlets Feed-1
 set SourceTags[0] SRC-1
 set TrendFrequency 20
-set useAutoConnect 0
 save case.txt
 recall case.txt PIPE-100")
+        Assert.Contains("box: : Please select all necessary input required to start the Server!!! -> OK", objRun.Output)
         Assert.EndsWith("Initialize: 8433" & vbLf, objRun.Output.Replace(vbCr, ""))
-        Assert.Equal("20 [Feed-1, (none)] [SRC-1] model.genkey", String.Join(" ", {"TrendFrequency", "Inlets", "SourceTags", "InputFile"}.Select(Function(s) objRun.Show(s))))
+        Assert.Equal("20 [Feed-1, (none)] [SRC-1] model.genkey 1", String.Join(" ", {"TrendFrequency", "Inlets", "SourceTags", "InputFile", "isConnected"}.Select(Function(s) objRun.Show(s))))
         Assert.True(File.Exists(Path.Combine(objRun.Folder, objRun.Show("SnapshotFile"))))
-        objRun.Run("press OpenConnectionMessage")
-        Assert.Equal("1", objRun.Show("isConnected"))
     End Sub
 
     <Fact>
@@ -49,6 +47,7 @@ save case.txt")
 stream Feed-1 40 6000 5 1
 stream Feed-2 40 6000 5 1
 stream Product 30 5000 8 1
+stream Product-2 30 5000 8 1
 add PIPE-100
 attach Inlets Feed-1")
         Assert.Contains("refused: Inlets = Feed-1", objRun.Output)
@@ -63,6 +62,10 @@ attach Inlets Feed-2
 attach Outlets Product
 attach ReferenceStream Product")
         Assert.Equal("[Feed-1, Feed-2, (none)] [New Inlet, New Inlet] [0, 0] [New Outlet] Product", String.Join(" ", {"Inlets", "SourceTags", "InletBoundaryCB", "BoundaryTags", "ReferenceStream"}.Select(Function(s) objRun.Show(s))))
+        objRun.Run("attach Outlets Product-2
+set bFlowSwitch[1] 1
+set OutletSourceCB[1] 1")
+        Assert.Equal("[0, 0]", objRun.Show("bFlowSwitch"))
         objRun.Run("detach Inlets 0")
         Assert.Equal("[Feed-2] [New Inlet]", objRun.Show("Inlets") & " " & objRun.Show("SourceTags"))
     End Sub
@@ -78,7 +81,7 @@ set olgaHost otherhost
 press msgSelectOlgaExe")
         Environment.SetEnvironmentVariable("OLGA_SERVERPATH", Nothing)
         Assert.Equal("model2.genkey other snap1.snp c:\pipe\bin\server.exe", String.Join(" ", {"InputFile", "olgaModelPath", "SnapshotFile", "olgaExe"}.Select(Function(s) objRun.Show(s))))
-        Assert.Contains("trace: METHOD -- VariableChanged", objRun.Output)
+        Assert.Contains("box: Open -> Cancel", objRun.Output)
     End Sub
 
     <Fact>
@@ -88,7 +91,7 @@ press msgSelectOlgaExe")
         Dim objRun As New Script("add PIPE-100
 press StartServer")
         Assert.False(File.Exists(strBatch))
-        Assert.Contains("trace: METHOD -- VariableChanged", objRun.Output)
+        Assert.Contains("box: : Please select all necessary input required to start the Server!!! -> OK", objRun.Output)
         objRun.Run("set olgaExe D:\Pipe\bin\server.exe
 set olgaModelPath E:\models
 set InputFile well.genkey
@@ -118,6 +121,9 @@ attach Inlets Feed-1
 set SourceTags[0] SRC-1
 set SourceTags[0] SRC-MUD
 set SourceTags[0] NOPE")
+        Assert.Contains("refused: SourceTags[0] = SRC-MUD", objRun.Output)
+        Assert.Contains("refused: SourceTags[0] = NOPE", objRun.Output)
+        Assert.Equal("[SRC-1]", objRun.Show("SourceTags"))
         Assert.Equal("[""SRC-MUD""] [MUD-1] [30] [1200] [""WELL-1""] [200] [PIPE-A] [4] [PIPE-A]", String.Join(" ", {"SourceLABELs", "SourceDRILLINGFLUIDLABELs", "SourceDrillingFluidTEMPERATUREs", "SourceDrillingFluidDENSITYs", "WellResevoirLABELs", "WellResevoirPRESSUREs", "HeatTransferBRANCHLABELs", "HeatTransferTAMBIENTs", "BranchNames"}.Select(Function(s) objRun.Show(s))))
         Assert.Contains("OUTLET.PTBOU", objRun.Show("TrendVariables"))
         Assert.Contains("trace: Available sources:" & vbLf & vbTab & "SRC-1" & vbLf & vbTab & "SRC-MUD" & vbLf & vbTab & "SRC-2", objRun.Output.Replace(vbCr, ""))
@@ -145,10 +151,12 @@ set SourceTags[0] NOPE")
 press msgAddController
 set HYSYSControllers[0] NOPE
 set HYSYSControllers[0] FIC-100
+set OLGAControllers[0] NOPE
 set OLGAControllers[0] CHOKE-CTRL
 set ControllersOn 1
 run 1")
         Assert.Contains("NOPE doesn't currently exist in this simulation.", objRun.Output)
+        Assert.Contains("refused: OLGAControllers[0] = NOPE", objRun.Output)
         Assert.Equal("[FIC-100] [CHOKE-CTRL]", objRun.Show("HYSYSControllers") & " " & objRun.Show("OLGAControllers"))
         Assert.Equal(0.4, CDbl(objRun.Tag("Sim.Model.CHOKE-CTRL.SETPOINT")), 6)
     End Sub

@@ -1,7 +1,8 @@
 ' Process simulator stand-in, the start: reads a command script (a file argument or standard
 ' input), one user action a line, and does the host's part: it defines components, streams and
 ' operations, starts the pipeline server stand-in, creates the extension by its ProgId and calls it
-' as the host does. A refused or failed line is printed and the script goes on.
+' as the host does; on a display it answers the extension's boxes as its user. A refused or failed
+' line is printed and the script goes on.
 Imports System.Globalization
 Imports System.IO
 Imports System.Reflection
@@ -15,6 +16,7 @@ Public Class HostSession
     Public Unit As Object
     Public Streams As New Dictionary(Of String, HostStream)
     Public Output As TextWriter
+    Public Answers As New Queue(Of DialogResult)
     Public Folder As String
     Public Definitions As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "OLGA.variables")
 
@@ -25,6 +27,10 @@ Public Class HostSession
     End Sub
 
     Public Sub RunScript(ByVal strLines As IEnumerable(Of String))
+        'the user answers the extension's boxes: a timer of this thread ticks inside a box's modal loop
+        Dim objUser As New Timer With {.Interval = 100}
+        AddHandler objUser.Tick, AddressOf AnswerBox
+        If Environment.GetEnvironmentVariable("DISPLAY") <> "" Then objUser.Start()
         For Each strLine As String In strLines
             strLine = strLine.Trim()
             If strLine = "" OrElse strLine.StartsWith("#") Then Continue For
@@ -35,7 +41,23 @@ Public Class HostSession
                 Output.WriteLine("failed: " & If(TypeOf ex Is TargetInvocationException, ex.InnerException.Message, ex.Message))
             End Try
         Next
+        objUser.Dispose()
     End Sub
+
+    'the next answer given by an answer line; else a message box takes its default button and a
+    'file or folder dialog is cancelled
+    Private Sub AnswerBox(ByVal sender As Object, ByVal e As EventArgs)
+        For Each objForm As Form In New ArrayList(Windows.Forms.Application.OpenForms)
+            If Not objForm.Modal OrElse objForm.DialogResult <> DialogResult.None Then Continue For
+            Dim objText As FieldInfo = objForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+            objForm.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), If(objText Is Nothing, DialogResult.Cancel, Answer(CType(objForm.AcceptButton, Button).Text)))
+            Output.WriteLine("box: " & objForm.Text & If(objText Is Nothing, "", ": " & CStr(objText.GetValue(objForm))) & " -> " & objForm.DialogResult.ToString())
+        Next
+    End Sub
+
+    Private Shared Function Answer(ByVal strWord As String) As DialogResult
+        Return [Enum].Parse(GetType(DialogResult), strWord.Replace("&", ""), True)
+    End Function
 
     Private Shared Function Num(ByVal strValue As String) As Double
         Return Double.Parse(strValue, CultureInfo.InvariantCulture)
@@ -128,6 +150,11 @@ Public Class HostSession
                 RecallVariables(Path.Combine(Folder, strWords(1)))
                 Unit = CreateUnit()
                 Output.WriteLine("Initialize: " & Unit.Initialize(Container, True))
+            Case "answer"
+                '   answer WORD ...: the user's answers to the next boxes, in order
+                For i As Integer = 1 To strWords.Length - 1
+                    Answers.Enqueue(Answer(strWords(i)))
+                Next
             Case "remove"
                 Unit.Terminate()
                 Unit = Nothing
