@@ -70,6 +70,10 @@ Public Class TextStream
         If AtEndOfStream Then Throw New EndOfStreamException("Input past end of file")
         Return mobjReader.ReadLine()
     End Function
+
+    Public Sub Close()
+        mobjReader.Close()
+    End Sub
 End Class
 
 End Namespace

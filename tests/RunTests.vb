@@ -21,6 +21,17 @@ run 1")
     End Sub
 
     <Fact>
+    Public Sub StreamsOfOneKindAndPhasesTheFlashLacksAreUpdated()
+        Dim objRun As New Script(Script.Mapped.Replace("attach Inlets Feed-2", "").Replace("set SourceTags[1] SRC-2", "set OutletSourceCB[0] 1").Replace("set BoundaryTags[0] OUTLET", "set BoundaryTags[0] SRC-2") & "run 1")
+        Assert.Equal("[-2.16]", objRun.Show("OutletGasMassFlows"))
+        objRun = New Script(Script.Mapped.Replace(" 0.5 0.3 0.2", " 0 0.6 0.4").Replace(" 0.6 0.3 0.1", " 0 0.6 0.4") & "serverset $SERVER Sim.Model.OUTLET.GLTHLBOU 0
+serverset $SERVER Sim.Model.OUTLET.GLTWTBOU 0
+run 1")
+        Assert.Contains("flash yields 0 flow for a GAS Phase", objRun.Output)
+        Assert.Equal({0, 0.6, 0.4}, objRun.Session.Streams("Product").Fluid.X())
+    End Sub
+
+    <Fact>
     Public Sub BalanceEquationsCarryTheCoefficientsInstead()
         Dim objRun As New Script(Script.Mapped & "set boolWritePFEquations 1
 run 1")
@@ -97,6 +108,17 @@ set SelectedPosition 0
 press msgPositionsViewClose")
         Assert.Contains("view opened: PositionsView", objRun.Output)
         Assert.Equal("[POS-1]", objRun.Show("TrendPositions"))
+        'a server that lists the checked variable last keeps its value
+        Dim strTags As List(Of String) = File.ReadAllLines(Path.Combine(objRun.Folder, "model.tags")).ToList()
+        Dim strLine As String = strTags.Find(Function(l) l.StartsWith("Sim.Model.OUTLET.PTBOU;"))
+        strTags.Remove(strLine)
+        File.WriteAllLines(Path.Combine(objRun.Folder, "model2.tags"), strTags.Concat({"Sim.Model.OUTLET.EXTRA;TrendType;-;Extra;1", strLine}))
+        objRun.Run("answer no
+press CloseConnectionMessage
+server $SERVER model2.tags
+press OpenConnectionMessage
+press LoadInputMsg")
+        Assert.Equal(52.5, CDbl(objRun.Show("TrendValues").Trim("["c, "]"c).Split({", "}, StringSplitOptions.None)(29)))
     End Sub
 
     <Fact>

@@ -66,8 +66,10 @@ attach ReferenceStream Product")
 set bFlowSwitch[1] 1
 set OutletSourceCB[1] 1")
         Assert.Equal("[0, 0]", objRun.Show("bFlowSwitch"))
-        objRun.Run("detach Inlets 0")
-        Assert.Equal("[Feed-2] [New Inlet]", objRun.Show("Inlets") & " " & objRun.Show("SourceTags"))
+        objRun.Run("detach Inlets 0
+set BoundaryTags[0] OUTLET
+detach Outlets 1")
+        Assert.Equal("[Feed-2] [New Inlet] [Product] [OUTLET]", String.Join(" ", {"Inlets", "SourceTags", "Outlets", "BoundaryTags"}.Select(Function(s) objRun.Show(s))))
     End Sub
 
     <Fact>
@@ -128,6 +130,19 @@ set SourceTags[0] NOPE")
         Assert.Contains("OUTLET.PTBOU", objRun.Show("TrendVariables"))
         Assert.Contains("trace: Available sources:" & vbLf & vbTab & "SRC-1" & vbLf & vbTab & "SRC-MUD" & vbLf & vbTab & "SRC-2", objRun.Output.Replace(vbCr, ""))
         Assert.Equal("OFF", objRun.Show("CompTrackTxt"))
+    End Sub
+
+    <Fact>
+    Public Sub KeysAreReadInAnyOrderUnitAndEnd()
+        Dim objRun As New Script("")
+        Dim strFile As String = Path.Combine(objRun.Folder, "model.genkey")
+        File.WriteAllText(strFile, File.ReadAllText(strFile).Replace("TEMPERATURE=WALL", "TEMPERATURE=WALL, DEBUG=(ON").Replace("LABEL=""SRC-MUD"", PIPE=PIPE-1, SECTION=2, DRILLINGFLUID=MUD-1, DENSITY=1200 kg/m3", "DRILLINGFLUID=MUD-1, LABEL=""SRC-MUD"", PIPE=PIPE-1, SECTION=2, DENSITY=10 lb/gal").Replace(", MASSFLOW=1 kg/s", vbLf & " SOURCE LABEL=""SRC-MUD2"", DRILLINGFLUID=MUD-1, DENSITY=0.05 lb/in3, MASSFLOW=1 kg/s").Replace("BRANCH=PIPE-A, TAMBIENT=4 C", "BRANCH=PIPE-A, PIPE=PIPE-1, TAMBIENT=4 C" & vbLf & " HEATTRANSFER BRANCH=PIPE-A, PIPE=PIPE-2, TAMBIENT=5 C"))
+        objRun.Run(Script.Mapped & "set SourceDrillingFluidTEMPERATUREs[0] 35
+set HeatTransferTAMBIENTs[1] 7
+run 1")
+        Assert.Equal("[""SRC-MUD"", ""SRC-MUD2""] [62.28833, 86.4] [-32767, 1] [PIPE-A]", String.Join(" ", {"SourceLABELs", "SourceDrillingFluidDENSITYs", "SourceDrillingFluidMASSFLOWs", "BranchNames"}.Select(Function(s) objRun.Show(s))))
+        Assert.Equal(35.0, CDbl(objRun.Tag("Sim.Model.SRC-MUD.TEMPERATURE")))
+        Assert.Equal(7.0, CDbl(objRun.Tag("Sim.Model.PIPE-A.TAMBIENT")))
     End Sub
 
     <Fact>

@@ -26,16 +26,17 @@ Partial Public Class OLGA
         ' The ErrHandler label only receives errors raised before this line.
         On Error Resume Next
 
+        mtypOutputTable.pdt = Nothing
         mtypOutputTable.pdt = mobjContainer.SimulationCase.DataTables.Item(strTableTitle)
 
         ' Reuses the table with this name if it exists and creates it otherwise, so repeated
         ' rebuilds keep a single table per unit.
         If mtypOutputTable.pdt Is Nothing Then mtypOutputTable.pdt = mobjContainer.SimulationCase.DataTables.Add(strTableTitle)
 
-        If mtypOutputTable.pdt Is Nothing Then Exit Function
+        If mtypOutputTable.pdt Is Nothing Then BuildOutputTable = False : Exit Function
 
         ' Transfer stays stopped while the definitions are removed and re-added. It is restarted
-        ' only after the last row is added.
+        ' after the last row is added, or when the position check below fails.
         mtypOutputTable.pdt.EndTransfer()
         With mtypOutputTable.pdt.VarDefinitions
             .RemoveAll()
@@ -62,6 +63,9 @@ Partial Public Class OLGA
                 numvars = numvars + mintBoundaryCount * 8
             End If
             numvars = numvars + mintControlCount * 1
+            ' Compositional runs add one mole fraction row per component for each source and
+            ' three mass fraction rows per component for each boundary.
+            If mirvCompositionalType = OLGACompositional_enum.COMPOSITIONAL Then numvars = numvars + (mintSourceCount + 3 * mintBoundaryCount) * mirfvComponentCount.Value
 
             ' When numvars is 0 this declares an empty array.
             Dim unitsarray(numvars - 1) As String
@@ -71,7 +75,7 @@ Partial Public Class OLGA
             Dim tmp_value() As Double, tmp_names() As String, tmp_obj() As Object
             Dim w As Short, whatobject As String, whatTag As String
             If mirvCompositionalType = OLGACompositional_enum.COMPOSITIONAL Then
-                If Not CheckPositions(True) Then Exit Function
+                If Not CheckPositions(True) Then BuildOutputTable = False : mtypOutputTable.pdt.StartTransfer() : Exit Function
             End If
             ' Pass 0 walks the inlet streams and pass 1 the outlet streams. Tags, objects and CB
             ' values are read from the matching parallel arrays.
@@ -156,21 +160,21 @@ Partial Public Class OLGA
                                 ' empty unit string.
                                 For indx = 0 To mirfvComponentCount.Value - 1
                                     unittab = ""
-                                    whatTag = " " & mitfvComponentNames.Values(indx).Values
+                                    whatTag = " " & mitfvComponentNames.Values(indx)
                                     .Add(mirfvBoundaryGasMassFracs.Variables(indx, boundarycount), whatobject & whatTag & " GasMassFrac", CStr(Bvarcount) & "_" & whatobject & "_" & whatTag & "_GAS_MASS_FRACTION", unittab, HYSYS.DataTableAccessMode_enum.dtam_Write)
                                     unitsarray(Bvarcount) = unittab
                                     Bvarcount = Bvarcount + 1
                                 Next
                                 For indx = 0 To mirfvComponentCount.Value - 1
                                     unittab = ""
-                                    whatTag = " " & mitfvComponentNames.Values(indx).Values
+                                    whatTag = " " & mitfvComponentNames.Values(indx)
                                     .Add(mirfvBoundaryOilMassFracs.Variables(indx, boundarycount), whatobject & whatTag & " OilMassFrac", CStr(Bvarcount) & "_" & whatobject & "_" & whatTag & "_OIL_MASS_FRACTION", unittab, HYSYS.DataTableAccessMode_enum.dtam_Write)
                                     unitsarray(Bvarcount) = unittab
                                     Bvarcount = Bvarcount + 1
                                 Next
                                 For indx = 0 To mirfvComponentCount.Value - 1
                                     unittab = ""
-                                    whatTag = " " & mitfvComponentNames.Values(indx).Values
+                                    whatTag = " " & mitfvComponentNames.Values(indx)
                                     .Add(mirfvBoundaryWaterMassFracs.Variables(indx, boundarycount), whatobject & whatTag & " WaterMassFrac", CStr(Bvarcount) & "_" & whatobject & "_" & whatTag & "_WATER_MASS_FRACTION", unittab, HYSYS.DataTableAccessMode_enum.dtam_Write)
                                     unitsarray(Bvarcount) = unittab
                                     Bvarcount = Bvarcount + 1
@@ -238,19 +242,19 @@ Partial Public Class OLGA
                             unitsarray(Bvarcount) = unittab
                             Bvarcount = Bvarcount + 1
                             tag_list.Add(whatobject & ".TM", 0)
-                            source_counter = source_counter + 1
                             If mirvCompositionalType = OLGACompositional_enum.COMPOSITIONAL Then
                                 ' Only the Z tag is requested for a source. The per-component mole
                                 ' fractions are added as table rows.
                                 tag_list.Add(whatobject & ".Z", 0)
                                 For indx = 0 To mirfvComponentCount.Value - 1
                                     unittab = ""
-                                    whatTag = " " & mitfvComponentNames.Values(indx).Values
+                                    whatTag = " " & mitfvComponentNames.Values(indx)
                                     .Add(mirfvOLGASourceMoleFracs.Variables(indx, source_counter), whatobject & whatTag & " MoleFrac", CStr(Bvarcount) & "_" & whatobject & "_" & whatTag & "_MoleFraction", unittab, HYSYS.DataTableAccessMode_enum.dtam_Write)
                                     unitsarray(Bvarcount) = unittab
                                     Bvarcount = Bvarcount + 1
                                 Next
                             End If
+                            source_counter = source_counter + 1
 
                         End If
                     End If
@@ -289,9 +293,10 @@ Partial Public Class OLGA
         End With
 
         ' GetServerData fills tag_list with the current server values. On failure
-        ' mboolUpdateOLGAOutputs is left unchanged and only the trace message is set.
+        ' mboolUpdateOLGAOutputs is left unchanged, the trace message is set and False returned.
         If Not mobjOlgaClient.GetServerData(tag_list) Then
             mstrTraceMsg = " Some error occured! Most likely the server has stopped"
+            BuildOutputTable = False
             Exit Function
         End If
         'NEU_Tag_Daten aus Server holen

@@ -37,6 +37,7 @@ Partial Public Class OLGA
         ' A missing table makes Item raise an error. Errors are ignored for this one call so the
         ' lookup falls through to Add.
         On Error Resume Next
+        mtypOutputTable.pdt = Nothing
         mtypOutputTable.pdt = mobjContainer.SimulationCase.DataTables.Item(strUnits)
         On Error GoTo errHandler
 
@@ -188,7 +189,7 @@ Partial Public Class OLGA
                         ' No rows are added when the component count is zero.
                         For k = 0 To mirfvComponentCount.Value - 1
                             strUnits = ""
-                            strTag = " " & mitfvComponentNames.Values(k).Values
+                            strTag = " " & mitfvComponentNames.Values(k)
                             ivds.Add(mirfvBoundaryGasMassFracs.Variables(k, mirfvCount), strRecord & strTag & " GasMassFrac", (intRow & "_" & strRecord & "_" & strTag & "_GAS_MASS_FRACTION"), strUnits, HYSYS.DataTableAccessMode_enum.dtam_Write)
                             arrTag(intRow) = strUnits
                             intRow = intRow + 1
@@ -196,7 +197,7 @@ Partial Public Class OLGA
 
                         For k = 0 To mirfvComponentCount.Value - 1
                             strUnits = ""
-                            strTag = " " & mitfvComponentNames.Values(k).Values
+                            strTag = " " & mitfvComponentNames.Values(k)
                             ivds.Add(mirfvBoundaryOilMassFracs.Variables(k, mirfvCount), strRecord & strTag & " OilMassFrac", (intRow & "_" & strRecord & "_" & strTag & "_OIL_MASS_FRACTION"), strUnits, HYSYS.DataTableAccessMode_enum.dtam_Write)
                             arrTag(intRow) = strUnits
                             intRow = intRow + 1
@@ -204,7 +205,7 @@ Partial Public Class OLGA
 
                         For k = 0 To mirfvComponentCount.Value - 1
                             strUnits = ""
-                            strTag = " " & mitfvComponentNames.Values(k).Values
+                            strTag = " " & mitfvComponentNames.Values(k)
                             ivds.Add(mirfvBoundaryWaterMassFracs.Variables(k, mirfvCount), strRecord & strTag & " WaterMassFrac", (intRow & "_" & strRecord & "_" & strTag & "_WATER_MASS_FRACTION"), strUnits, HYSYS.DataTableAccessMode_enum.dtam_Write)
                             arrTag(intRow) = strUnits
                             intRow = intRow + 1
@@ -272,7 +273,7 @@ Partial Public Class OLGA
 
                         For k = 0 To mirfvComponentCount.Value - 1
                             strUnits = ""
-                            strTag = " " & mitfvComponentNames.Values(k).Values
+                            strTag = " " & mitfvComponentNames.Values(k)
                             ivds.Add(Me.mirfvOLGASourceMoleFracs.Variables(k, mirfvCounts), _
                                 strRecord & strTag & " MoleFrac", (intRow & "_" & strRecord & "_" & strTag & "_MoleFraction"), strUnits, HYSYS.DataTableAccessMode_enum.dtam_Write)
                             arrTag(intRow) = strUnits

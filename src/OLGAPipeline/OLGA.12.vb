@@ -226,10 +226,9 @@ MethodError:
         Dim dblOutletOilMassFrac As Double
         Dim dblOutletWaterMassFrac As Double
         Dim objFluidTo As HYSYS.Fluid
-        ' The upper bound is the component count, so each array has count + 1 elements. The loops
-        ' below fill only 0 to count - 1.
-        Dim dblOutletComponantMoleFrac() As Double = New Double(CInt(mirfvComponentCount.Value)) {}
-        Dim dblOutletComponantMassFlow() As Double = New Double(CInt(mirfvComponentCount.Value)) {}
+        ' One element per component, as the stream's own arrays hold.
+        Dim dblOutletComponantMoleFrac() As Double = New Double(CInt(mirfvComponentCount.Value) - 1) {}
+        Dim dblOutletComponantMassFlow() As Double = New Double(CInt(mirfvComponentCount.Value) - 1) {}
         'Unit Process Variables:
         Dim objStream As HYSYS.ProcessStream
         Dim dblOutletTotalMassFlow As Double
@@ -296,9 +295,9 @@ MethodError:
                             ' derivative by the pressure difference. For example, a derivative of
                             ' 0.002 with stream P 1500 and boundary P 1490 adds 0.002 * 10 * 1000
                             ' = 20.
-                            dblEstBGasF = dblEstBGasF + mirfvBoundaryDerivs.Variables(OLGAphase_enum.olgaGas, iCountBoundary) * dblDeltaP * 1000
-                            dblEstBOilF = dblEstBOilF + mirfvBoundaryDerivs.Variables(OLGAphase_enum.olgaOil, iCountBoundary) * dblDeltaP * 1000
-                            dblEstBWaterF = dblEstBWaterF + mirfvBoundaryDerivs.Variables(OLGAphase_enum.olgaWater, iCountBoundary) * dblDeltaP * 1000
+                            dblEstBGasF = dblEstBGasF + mirfvBoundaryDerivs.Values(OLGAphase_enum.olgaGas, iCountBoundary) * dblDeltaP * 1000
+                            dblEstBOilF = dblEstBOilF + mirfvBoundaryDerivs.Values(OLGAphase_enum.olgaOil, iCountBoundary) * dblDeltaP * 1000
+                            dblEstBWaterF = dblEstBWaterF + mirfvBoundaryDerivs.Values(OLGAphase_enum.olgaWater, iCountBoundary) * dblDeltaP * 1000
                         End If
                         dblEstSumFlows = dblEstBGasF + dblEstBOilF + dblEstBWaterF
                         ' For boundary streams the decision is re-made from the estimated total,
@@ -321,7 +320,7 @@ MethodError:
                             For i1 = 0 To CInt(mirfvComponentCount.Value - 1)
                                 ' Component flow = gas frac * gas flow + oil frac * oil flow +
                                 ' water frac * water flow for this boundary.
-                                dblOutletComponantMassFlow(i1) = mirfvBoundaryGasMassFracs.Values(i1, iCountBoundary).Values * dblEstBGasF + mirfvBoundaryOilMassFracs.Values(i1, iCountBoundary).Values * dblEstBOilF + mirfvBoundaryWaterMassFracs.Values(i1, iCountBoundary).Values * dblEstBWaterF
+                                dblOutletComponantMassFlow(i1) = mirfvBoundaryGasMassFracs.Values(i1, iCountBoundary) * dblEstBGasF + mirfvBoundaryOilMassFracs.Values(i1, iCountBoundary) * dblEstBOilF + mirfvBoundaryWaterMassFracs.Values(i1, iCountBoundary) * dblEstBWaterF
                                 ' A component flowing against the total is set to zero, so the
                                 ' stream then carries less mass than the phase flows add up to.
                                 If Math.Sign(dblOutletComponantMassFlow(i1)) * Math.Sign(dblEstSumFlows) < 0 Then
@@ -330,16 +329,16 @@ MethodError:
                                 End If
                             Next i1
                             objFluidTo = objStream.DuplicateFluid
-                            Array.Copy(dblOutletComponantMassFlow, objFluidTo.MassFlows.Values, dblOutletComponantMassFlow.Length)
+                            objFluidTo.MassFlows.SetValues(dblOutletComponantMassFlow)
                             Call mobjDynContainer.UpdateStreamFluidFromFluid(objStream, objFluidTo, True)
                         Else
                             ' Source streams take their mole fractions straight from the OLGA
                             ' source array, using the source counter.
                             For i2 = 0 To CInt(mirfvComponentCount.Value - 1)
-                                dblOutletComponantMoleFrac(i2) = mirfvOLGASourceMoleFracs.Variables(i2, iCountImaginary)
+                                dblOutletComponantMoleFrac(i2) = mirfvOLGASourceMoleFracs.Values(i2, iCountImaginary)
                             Next i2
                             objFluidTo = objStream.DuplicateFluid
-                            Array.Copy(dblOutletComponantMoleFrac, objFluidTo.MolarFractions.Values, dblOutletComponantMoleFrac.Length)
+                            objFluidTo.MolarFractions.SetValues(dblOutletComponantMoleFrac)
                             Call mobjDynContainer.UpdateStreamFluidFromFluid(objStream, objFluidTo, True)
                         End If
                     End If
@@ -447,9 +446,10 @@ MethodError:
         On Error GoTo MethodError
 
         strNumberString = ""
+        blnMessage = False
 
-        ' The upper bound is UBound - 1, so the last definition string is never searched. The loop
-        ' does not stop on a match, so the last matching string wins.
+        ' The upper bound is UBound - 1: the parse leaves one empty slot after the last definition
+        ' string. The loop does not stop on a match, so the last matching string wins.
         For intIndex = 0 To UBound(mitfvSourceDefinitionStrings) - 1
             'REQ00015
             'The OLGA HYSYS Link will support the use of both the working standard substitutions and the old biased (by location) substitution.  That is to say that,
@@ -493,14 +493,14 @@ MethodError:
                             iValueLen = 1
                             strValue = ""
                             blnContinue = True
-                            ' Characters after "=" are taken while the text stays numeric, and the
-                            ' last numeric prefix is kept. For "TEMPERATURE=45.5,", the prefixes
-                            ' "4", "45", "45." and "45.5" pass, and "45.5," stops the loop, giving
-                            ' 45.5.
+                            ' Characters after "=" are taken while the text stays numeric and the
+                            ' line goes on, and the last numeric prefix is kept. For
+                            ' "TEMPERATURE=45.5,", the prefixes "4", "45", "45." and "45.5" pass, and
+                            ' "45.5," stops the loop, giving 45.5.
                             Do While blnContinue
                                 strNumberString = strValue
                                 strValue = Mid(mitfvSourceDefinitionStrings(intIndex), intIndex2 + iTempPresFlow + i, iValueLen)
-                                blnContinue = IsNumeric(strValue)
+                                blnContinue = IsNumeric(strValue) And Len(strValue) = iValueLen
                                 iValueLen = iValueLen + 1
                             Loop
                             ' The implicit string-to-Double conversion relies on Option Strict
@@ -557,7 +557,7 @@ MethodError:
 
                             strValue = Mid(mitfvSourceDefinitionStrings(intIndex), intIndex2 + iTempPresFlow + i, iValueLen)
 
-                            blnContinue = IsNumeric(strValue)
+                            blnContinue = IsNumeric(strValue) And Len(strValue) = iValueLen
                             iValueLen = iValueLen + 1
                         Loop
 
@@ -576,8 +576,6 @@ MethodError:
         Next intIndex
 
         'Central location to update process stream temp, pres. and massflow.
-
-        blnMessage = False
 
         objFluid = stream.DuplicateFluid
         If dblTemperature <> -32767 Then objFluid.Temperature.SetValue(dblTemperature)

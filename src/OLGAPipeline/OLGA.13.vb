@@ -82,23 +82,27 @@ Partial Public Class OLGA
 
 
 
-        ' These checks only write a trace message. They do not change any flow or phase flag.
+        ' A phase that OLGA reports and the flash does not yield has its OLGA flow set to 0.
         If Not boolGasPhase And olgaGasMassFlow > 0.0 Then
           mstrTraceMsg = "HYSYS Stream: " & strmName & " flash yields 0 flow for a GAS Phase that OLGA says is present. The OLGA flow is set to 0, Current OLGA Simulation Time=" & CStr(mirvOlgaSimTime.Value) & "sec."
           mobjContainer.Trace(mstrTraceMsg, True)
+          olgaGasMassFlow = 0.0
 
         End If
         If Not boolOilPhase And olgaOilMassFlow > 0.0 Then
           mstrTraceMsg = "HYSYS Stream: " & strmName & " flash yields 0 flow for a Oil Phase that OLGA says is present. The OLGA flow is set to 0, Current OLGA Simulation Time=" & CStr(mirvOlgaSimTime.Value) & "sec."
           mobjContainer.Trace(mstrTraceMsg, True)
+          olgaOilMassFlow = 0.0
 
         End If
 
         If Not boolWatPhase And olgaH2OMassFlow > 0.0 Then
           mstrTraceMsg = "HYSYS Stream: " & strmName & " flash yields 0 flow for a H2O Phase that OLGA says is present. The OLGA flow is set to 0, Current OLGA Simulation Time=" & CStr(mirvOlgaSimTime.Value) & "sec."
           mobjContainer.Trace(mstrTraceMsg, True)
-
+          olgaH2OMassFlow = 0.0
         End If
+        ' With nothing left to flow, the stream's current composition is kept as for a zero total.
+        If olgaGasMassFlow = 0.0 And liquid_MassFlow = 0.0 Then Return objFluid.MolarFractions.Values
 
         ' If the flash yields exactly one phase, that phase's composition is returned as is,
         ' whatever split OLGA reports.
@@ -252,7 +256,7 @@ ErrorTrap:
           AddANewValue(TrendComponentIndices, 0)
         Else
           AddANewText(mirfvTrendComponents, "")
-          AddANewValue(TrendComponentIndices, 0)
+          AddANewValue(TrendComponentIndices, HYSYS.EmptyValue_enum.HEmpty)
         End If
 
         BuildTrendTable()

@@ -263,8 +263,9 @@ ErrHand:
             'Initialize links for if the OLGA EndTime is reset, the SimTime is also reset.
             JunkControllerReductions = False
             ' mboolRunOLGAStandalone is already True here, so the FinishRunOlga handler treats the
-            ' coming step as standalone and copies its outputs back. That handler clears the flag.
-            If InitializeSystem(JunkControllerReductions) = False Then Exit Sub
+            ' coming step as standalone and copies its outputs back. That handler clears the flag,
+            ' and so does a run that fails to start.
+            If InitializeSystem(JunkControllerReductions) = False Then mboolRunOLGAStandalone = False : Exit Sub
 
             'Step To The end of the simulation: StepOLGA moves the clock by the time left
             Time = mirvOlgaEndTime.Value - mirvOlgaSimTime.Value
@@ -275,6 +276,7 @@ ErrHand:
             Exit Sub
 
 ErrHand:
+            mboolRunOLGAStandalone = False
             ReportError("METHOD -- RunOLGA: " & Err.Description)
             Exit Sub
 
@@ -444,9 +446,9 @@ ErrHand:
                 tempOutputArray = mobjOlgaClient.stepOutputs
 
                 'Set Fill the OutputTable, 
-                If mtypOutputTable.pdt Is Nothing Then Exit Sub
-                ' When the output table is Nothing, the handler returns here before the standalone
-                ' flag is cleared.
+                If mtypOutputTable.pdt Is Nothing Then mboolRunOLGAStandalone = False : Exit Sub
+                ' When the output table is Nothing, the handler clears the standalone flag and
+                ' returns here.
                 mtypOutputTable.pdt.SetValues(mtypOutputTable.tags, tempOutputArray, mtypOutputTable.Units)
 
                 'Convert Signs ie + into the sign convention used by HYSYS
@@ -507,7 +509,8 @@ ErrHand:
 
             On Error GoTo ErrHand
 
-            'if no P/Q equations are used in OLGA then exit early
+            'with P/Q equations HYSYS solves the link's pressures and flows, so exit early; without
+            'them the source pressures and boundary flows from OLGA are written as the specs below
             If mirvWritePFEquations.Value = 1 Then Return True
 
             '------------------------------------------------------
@@ -799,9 +802,8 @@ ErrHand:
         Public Sub Change_SourceDRILLINGFLUIDs()
 
             Dim IDFS As Short
-            ' This dictionary is created once, outside the loop, and is never cleared. Each send
-            ' therefore also carries the entries added for earlier sources. If a label repeats,
-            ' Add raises on the duplicate key and the handler ends the whole pass.
+            ' This dictionary is created once, outside the loop, and cleared for each source, so
+            ' each send carries that source's entries only.
             Dim KeywordValues As New System.Collections.Generic.Dictionary(Of String, Double)
             Dim SourceLabelsArray() As String
             Dim KeyWordData As OLGA.typeKeywordData
@@ -820,6 +822,7 @@ ErrHand:
             For IDFS = 0 To mNumDrillingFluidSources - 1
 
                 If mboolSourceDrillingFluidUpdateReq(IDFS) Then
+                    KeywordValues.Clear()
 
                     ' Create Full Name
                     AddOLGANameStr = SourceLabelsArray(IDFS).ToString()

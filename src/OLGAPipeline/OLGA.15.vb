@@ -34,7 +34,7 @@ Namespace OLGAPipeline
             mNumDrillingFluidSources = 0
             For i = 0 To UBound(mKeywordData)
                 If InStr(mKeywordData(i).Keyword, "SOURCE") <> 0 Then
-                    If FindKeyIndex(mKeywordData(i), "DRILLINGFLUID") > 0 Then
+                    If FindKeyIndex(mKeywordData(i), "DRILLINGFLUID") >= 0 Then
                         ' The array grows by one per matching SOURCE and is not cleared first.
                         ' Entries past mNumDrillingFluidSources - 1 can be stale and are never
                         ' read.
@@ -133,9 +133,10 @@ Namespace OLGAPipeline
                     keyi = GetKeyBySearch(mKeywordData(mSourceDrillingFluidKeywordIndeces(i)), "TEMPERATURE")
                     AddANewValue(mirfvSourceDrillingFluidTEMPERATUREs, HYSYS.EmptyValue_enum.HEmpty)
                     ' The tables were emptied above, so the value just appended is at index i. It
-                    ' is read back in the key's own units, set, and written back in those units.
+                    ' is read back in the key's own units, set, and written back in those units. A
+                    ' blank or non-numeric file value stays empty.
                     dblValue = mirfvSourceDrillingFluidTEMPERATUREs.GetValues(keyi.HYSYSUnits)
-                    dblValue(i) = keyi.value
+                    dblValue(i) = IIf(IsNumeric(keyi.value), keyi.value, HYSYS.EmptyValue_enum.HEmpty)
                     mirfvSourceDrillingFluidTEMPERATUREs.SetValues(dblValue, keyi.HYSYSUnits)
                     ' Rebuilt values are marked as defaulted, since they come from the input file
                     ' and not from the user.
@@ -144,21 +145,21 @@ Namespace OLGAPipeline
                     keyi = GetKeyBySearch(mKeywordData(mSourceDrillingFluidKeywordIndeces(i)), "DENSITY")
                     AddANewValue(mirfvSourceDrillingFluidDENSITYs, HYSYS.EmptyValue_enum.HEmpty)
                     dblValue = mirfvSourceDrillingFluidDENSITYs.GetValues(keyi.HYSYSUnits)
-                    dblValue(i) = keyi.value
+                    dblValue(i) = IIf(IsNumeric(keyi.value), keyi.value, HYSYS.EmptyValue_enum.HEmpty)
                     mirfvSourceDrillingFluidDENSITYs.SetValues(dblValue, keyi.HYSYSUnits)
                     mirfvSourceDrillingFluidDENSITYs.SetModifyState(HYSYS.VariableStatus_enum.vsDefaultedValue)
                     'VISCOSITY
                     keyi = GetKeyBySearch(mKeywordData(mSourceDrillingFluidKeywordIndeces(i)), "VISCOSITY")
                     AddANewValue(mirfvSourceDrillingFluidVISCOSITYs, HYSYS.EmptyValue_enum.HEmpty)
                     dblValue = mirfvSourceDrillingFluidVISCOSITYs.GetValues(keyi.HYSYSUnits)
-                    dblValue(i) = keyi.value
+                    dblValue(i) = IIf(IsNumeric(keyi.value), keyi.value, HYSYS.EmptyValue_enum.HEmpty)
                     mirfvSourceDrillingFluidVISCOSITYs.SetValues(dblValue, keyi.HYSYSUnits)
                     mirfvSourceDrillingFluidVISCOSITYs.SetModifyState(HYSYS.VariableStatus_enum.vsDefaultedValue)
                     'MASSFLOW
                     keyi = GetKeyBySearch(mKeywordData(mSourceDrillingFluidKeywordIndeces(i)), "MASSFLOW")
                     AddANewValue(mirfvSourceDrillingFluidMASSFLOWs, HYSYS.EmptyValue_enum.HEmpty)
                     dblValue = mirfvSourceDrillingFluidMASSFLOWs.GetValues(keyi.HYSYSUnits)
-                    dblValue(i) = keyi.value
+                    dblValue(i) = IIf(IsNumeric(keyi.value), keyi.value, HYSYS.EmptyValue_enum.HEmpty)
                     mirfvSourceDrillingFluidMASSFLOWs.SetValues(dblValue, keyi.HYSYSUnits)
                     mirfvSourceDrillingFluidMASSFLOWs.SetModifyState(HYSYS.VariableStatus_enum.vsDefaultedValue)
                 Next i
@@ -235,6 +236,7 @@ ErrorTrap:
 
             For i = 0 To mNumWells - 1
                 If mboolWellResevoirUpdateReq(i) Then
+                    ListOfKeyword.Clear()
 
                     ' RESTEMPERATURE
                     Label = LabelValues(i).ToString()
@@ -253,10 +255,8 @@ ErrorTrap:
                         ' example, 50 with BackToOLGAMultiplyby 0.01 is sent as 0.5.
                         dblValue = mirfvWellResevoirTEMPERATUREs.GetValues(All_key.KeyInputs(Key_Index).HYSYSUnits)(i) * All_key.KeyInputs(Key_Index).BackToOLGAMultiplyby
 
-                        ' ListOfKeyword is never cleared, so each well's send also carries the
-                        ' entries of earlier wells in this pass. Dictionary.Add throws on a
-                        ' repeated key, so two wells with the same label end the method through
-                        ' ErrorTrap.
+                        ' ListOfKeyword is cleared for each well, so each send carries that
+                        ' well's entries only.
                         ListOfKeyword.Add(Label & "." & WellKeyword, dblValue)
 
                     End If
@@ -473,18 +473,13 @@ ErrorTrap:
                             ObjStreams = miofvHYSYSOutlets.Objects
                         End If
 
-                        ' The first non-empty side, inlets before outlets, supplies the reference
-                        ' fluid package.
-                        If sFluidPack = "" And UBound(ObjStreams) > -1 Then
-                            sFluidPack = ObjStreams(0).FluidPackage.UniqueID
-
-
-                        End If
-
                         For i = 0 To UBound(ObjStreams)
                             ' Empty slots in the stream lists are skipped.
                             If ObjStreams(i) Is Nothing Then Continue For
                             objstream = ObjStreams(i)
+                            ' The first attached stream, inlets before outlets, supplies the
+                            ' reference fluid package.
+                            If sFluidPack = "" Then sFluidPack = objstream.FluidPackage.UniqueID
                             If Not (objstream Is Nothing) Then
                                 'Check whether fluid package is the same
                                 If Not objstream.FluidPackage.UniqueID = sFluidPack Then

@@ -255,9 +255,9 @@ UpdateHEATTRANSFERMatrixError:
         Dim index As Short
 
         On Error GoTo Change_HEATTRANSFER_TAMBIENTsError
-        ' This dictionary is shared across the loop, so each send also carries every tag added for
-        ' earlier branches. If two boundaries share a branch label (for example two GLOBAL rows),
-        ' Add throws and the handler ends the method. The remaining boundaries are then not sent.
+        ' This dictionary is cleared for each boundary, so each send carries that boundary's tags
+        ' only, and boundaries that share a branch label (for example two GLOBAL rows) are each
+        ' sent.
         Dim hash_table As New Dictionary(Of String, Double)
 
         Dim branches() As String
@@ -267,6 +267,7 @@ UpdateHEATTRANSFERMatrixError:
         For i = 0 To mNumHeatTransfer - 1
             ' Only boundaries flagged by UpdateHEATTRANSFERMatrix are sent.
             If mboolHeatTransferUpdateReq(i) = True Then
+                hash_table.Clear()
                 Dim branch_name As String = branches(i).ToString()
                 ' Only leading and trailing double quotes are stripped. A label "RISER" becomes
                 ' the tags RISER.TAMBIENT, RISER.INTAMBIENT and RISER.OUTTAMBIENT.

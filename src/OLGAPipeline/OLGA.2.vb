@@ -86,10 +86,12 @@ Partial Public Class OLGA
             mirvUseAutoConnect.Value = 0
 
             ' A failure inside GetOlgaServerPath is tolerated. Execution resumes at
-            ' MakeBackupPath, and the general handler is restored before any other step runs.
+            ' MakeBackupPath, where the error is cleared and the general handler restored before
+            ' any other step runs.
             On Error GoTo MakeBackupPath
             GetOlgaServerPath()
 MakeBackupPath:
+            On Error GoTo -1
             On Error GoTo GeneralErrorHandler
 
             mitvOlgaModelPath.Value = mitvOlgaExe.Value
@@ -272,22 +274,21 @@ MakeBackupPath:
 
             mirvUseAutoConnect.Value = IIf(mirvUseAutoConnect.Value = HYSYS.EmptyValue_enum.HEmpty, 1, mirvUseAutoConnect.Value)
 
-            ' On a mismatch, one zero is appended for each inlet, added after whatever entries are
-            ' already stored.
+            ' On a mismatch, zeros are appended after the stored entries up to one for each inlet.
             If mintInletCount <> UBound(mirfvInletBoundaryCB.Values) + 1 Then
-                For i1 = 1 To mintInletCount
+                For i1 = UBound(mirfvInletBoundaryCB.Values) + 2 To mintInletCount
                     AddANewValue(mirfvInletBoundaryCB, 0)
                 Next
             End If
 
             If mintOutletCount <> UBound(mirfvOutletSourceCB.Values) + 1 Then
-                For i1 = 1 To mintOutletCount
+                For i1 = UBound(mirfvOutletSourceCB.Values) + 2 To mintOutletCount
                     AddANewValue(mirfvOutletSourceCB, 0)
                 Next
             End If
 
             If mintOutletCount <> UBound(mirfvOutletFlowSwitch.Values) + 1 Then
-                For i1 = 1 To mintOutletCount
+                For i1 = UBound(mirfvOutletFlowSwitch.Values) + 2 To mintOutletCount
                     AddANewValue(mirfvOutletFlowSwitch, 0)
                 Next
             End If

@@ -205,7 +205,7 @@ ErrHandler:
 
         Dim intCurrentUbound As Short
         Dim intNewUbound As Short
-        Dim ValueBuffer As Object(,)
+        Dim ValueBuffer As Double(,)
         Dim dblbuffer(,) As Double = Nothing
 
         On Error GoTo ErrHandler
@@ -561,6 +561,8 @@ ErrHandler:
         If Not WaitForOLGAToCompleteIntegration() Then
             Exit Function
         End If
+        ' Set here, so that a failure flagged below is what the caller gets.
+        PreProcessStates = True
 
         mdblHysysTime = mobjContainer.SimulationCase.Solver.Integrator.CurrentTimeValue
 
@@ -659,6 +661,7 @@ ErrHandler:
             ' Exiting here returns False and skips the OLGA step below. It also leaves
             ' mboolUpdateOLGAOutputs set, so the outputs are processed again on the next call.
             If mtypOutputTable.pdt Is Nothing Then
+                PreProcessStates = False
                 Exit Function
             End If
 
@@ -673,7 +676,7 @@ ErrHandler:
             For intPositionCount = 0 To UBound(mtypOutputTable.tags)
                 'Pick up only the gas and liquid Outlet MudMass flows
                 If InStr(mtypOutputTable.tags(intPositionCount), "GTOMUD") > 0 OrElse InStr(mtypOutputTable.tags(intPositionCount), "GTWMUD") > 0 Then
-                    mirfvBoundaryMudMassFlows.Values(0, j) = sngStepoutputs(intPositionCount)
+                    mirfvBoundaryMudMassFlows.Variables(0, j).Value = sngStepoutputs(intPositionCount)
                     j = j + 1
                 End If
             Next
@@ -699,7 +702,6 @@ ErrHandler:
             mirvOlgaSimTime.Value = dblSimTime
         End If
 
-        PreProcessStates = True
         Exit Function
 
 ErrHandler:

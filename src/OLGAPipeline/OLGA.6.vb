@@ -261,7 +261,7 @@ ErrorHandler:
         ElseIf (menumOlgaStatus = OlgaStatus_enum.ServerStarted) Then
             mitvStatusMessage.Value = "OLGA Input File is not Loaded"
             mirvStatusColour.Value = 42
-        ElseIf (menumOlgaStatus <> OlgaStatus_enum.ServerReady) Then
+        ElseIf (menumOlgaStatus <> OlgaStatus_enum.ServerReady And menumOlgaStatus <> OlgaStatus_enum.SnapNotLoaded) Then
             mitvStatusMessage.Value = "OLGA Server is not Initialized"
             mirvStatusColour.Value = 42
         ElseIf (menumOlgaStatus = OlgaStatus_enum.SnapNotLoaded) Then
@@ -544,6 +544,7 @@ ErrorHandler:
                 mitfvHeatTransferDefinitionStrings(iHeatTransferStringsFound - 1) = Trim(strHeatTransferString)
             End If
         End While
+        fTextStream.Close()
 
         Exit Sub
 
@@ -551,6 +552,7 @@ ErrorHandler:
         Dim strTraceMsg As String
         strTraceMsg = "METHOD -- Parse_OLGA_Input_File: " & Err.Description
         ReportError(strTraceMsg)
+        If fTextStream IsNot Nothing Then fTextStream.Close()
     End Sub
 
     ''' <summary>
@@ -601,6 +603,7 @@ ErrorHandler:
                 intKeywordCount = intKeywordCount + 1
             End If
         End While
+        fTextStream.Close()
 
         i = 0
         While i <= UBound(mKeywordData)
@@ -617,6 +620,7 @@ ErrorHandler:
 
 ErrorHandler:
         ReportError("METHOD -- NewParse_OLGA_Input_File: " & Err.Description)
+        If fTextStream IsNot Nothing Then fTextStream.Close()
     End Sub
 
     ''' <summary>

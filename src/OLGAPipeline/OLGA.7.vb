@@ -32,10 +32,10 @@ Partial Public Class OLGA
         'Get the first key value
         Priorindex = index
         text = ""
-        ' Scans to the next comma, but a comma inside parentheses does not end the group, so list
-        ' values stay in one key. The character at Priorindex is never tested for "(" because
-        ' index moves before each read.
-        While (InStr(text, ",") = 0 And index <= Len(Textline)) Or ParenthesisOpen
+        ' Scans to the next comma or the end of the line, but a comma inside parentheses does not
+        ' end the group, so list values stay in one key. The character at Priorindex is never
+        ' tested for "(" because index moves before each read.
+        While (InStr(text, ",") = 0 Or ParenthesisOpen) And index <= Len(Textline)
             index = index + 1
             text = Mid(Textline, index, 1)
             If InStr(text, "(") > 0 Then
@@ -131,15 +131,15 @@ Partial Public Class OLGA
                         myKey.value = myKey.value / myKey.BackToOLGAMultiplyby
                     Case "lb/in3"
                         myKey.HYSYSUnits = "lb/ft3"
-                        myKey.BackToOLGAMultiplyby = 0.000782472613458529
+                        myKey.BackToOLGAMultiplyby = 0.000578703703703704
                         myKey.value = myKey.value / myKey.BackToOLGAMultiplyby
                     Case "lb/gal"
-                        ' Units is also rewritten here, so the rebuilt definition string labels
-                        ' the multiplied value lb/ft3, not lb/gal.
+                        ' Units is also rewritten here, so the rebuilt definition string writes
+                        ' the converted value in lb/ft3, not lb/gal.
                         myKey.Units = "lb/ft3"
                         myKey.HYSYSUnits = "lb/ft3"
-                        myKey.BackToOLGAMultiplyby = 6.228833
-                        myKey.value = myKey.value / myKey.BackToOLGAMultiplyby
+                        myKey.BackToOLGAMultiplyby = 1
+                        myKey.value = myKey.value * 6.228833
                     Case "scf/stb"
                         myKey.HYSYSUnits = "SCF/bbl"
                         myKey.BackToOLGAMultiplyby = 1
@@ -351,6 +351,7 @@ ERRHANDLER:
 
         strs = mitfvTrendVariableName.Values
         strunit = mitfvTRUnits.Values
+        Dim strOldNames() As String = strs
         ' After this call, strs and strunit are used as the variable names and units from OLGA.
         mobjOlgaClient.GetPositionTrend(strs, strunit)
 
@@ -376,7 +377,7 @@ ERRHANDLER:
             If trendLabels.Contains(strs(intCount)) Then
                 ' set the check value so that it is selected
                 TrendCheck(intCount) = 1
-                InputData(intCount) = mirfvTRValues.Values(intCount)
+                InputData(intCount) = mirfvTRValues.Values(Array.IndexOf(strOldNames, strs(intCount)))
                 ' Removing the name means a name listed twice by OLGA is checked only at its first
                 ' position.
                 trendLabels.Remove(strs(intCount))

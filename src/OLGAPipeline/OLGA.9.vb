@@ -67,6 +67,7 @@ Partial Public Class OLGA
         ' Looking up a table that does not exist raises an error. Resume Next lets the lookup fall
         ' through so the Add below can create the table.
         On Error Resume Next
+        mtypInputTable.pdt = Nothing
         mtypInputTable.pdt = mobjContainer.SimulationCase.DataTables(lstrDataTableName)
 
         On Error GoTo ErrorHandler
@@ -233,7 +234,7 @@ Partial Public Class OLGA
 
                                 For iIndex = 0 To mirfvComponentCount.Value - 1
                                     lstrVariableUnits = ""
-                                    lvarInStr1 = " " & mitfvComponentNames.Values(iIndex).Values
+                                    lvarInStr1 = " " & mitfvComponentNames.Values(iIndex)
 
                                     If lvarFeedIndex = 1 Then
                                         .Add(ltempFluidMolFrac.Variables(iIndex), lstrStreamTagName & lvarInStr1 & " MoleFrac", CStr(lintHeadIndex) & "_" & lstrStreamTagName & "_" & lvarInStr1 & "_MoleFrac", lstrVariableUnits, HYSYS.DataTableAccessMode_enum.dtam_Read)
@@ -342,7 +343,7 @@ Partial Public Class OLGA
                                 ltempFluidMolFrac = lbdnStreamDefinition.GetFluid.MolarFractions
                                 For iIndex = 0 To mirfvComponentCount.Value - 1
                                     lstrVariableUnits = ""
-                                    lvarInStr1 = " " & mitfvComponentNames.Values(iIndex).Values
+                                    lvarInStr1 = " " & mitfvComponentNames.Values(iIndex)
 
                                     If lvarFeedIndex = 1 Then
                                         .Add(ltempFluidMolFrac.Variables(iIndex), lstrStreamTagName & lvarInStr & lvarInStr1 & " MoleFrac", CStr(lintHeadIndex) & "_" & lstrStreamTagName & "_" & lvarInStr1 & "_MoleFrac", lstrVariableUnits, HYSYS.DataTableAccessMode_enum.dtam_Read)
@@ -357,14 +358,15 @@ Partial Public Class OLGA
                             Next
 
                             ' Indexes the per-source variable arrays and the definition strings,
-                            ' and advances only for sources that received entries.
+                            ' and advances for every source stream.
                             lintTempDrillingFluid = lintTempDrillingFluid + 1
                             lintTempCounter = lintTempCounter + 1
 
                         Else    'Its a Drilling fluid
                             ' Drilling-fluid sources get no table entries and no name or size
-                            ' slot.
+                            ' slot, but take their source index so later sources read their own.
                             mobjContainer.Trace("Skipping Source with DRILLING_FLUID", True)
+                            lintTempDrillingFluid = lintTempDrillingFluid + 1
                         End If
 
                     End If

@@ -86,7 +86,7 @@ Partial Public Class OLGA
                     '... or shrunk, in which case remove and uninitialize
                 ElseIf mintOutletCount < (UBound(mitfvOLGAOutletTags.Values) + 1) And Wrapper.NewObjectValue Is Nothing Then
 
-                    Call RemoveAnOutlet(CShort(mirvBoundaryIndex.Value))
+                    Call RemoveAnOutlet(CShort(Wrapper.Index1))
 
                 End If
 

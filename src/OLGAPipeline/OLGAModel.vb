@@ -27,7 +27,7 @@ Partial Public Class OLGA
             ' cmd. With no colon the line is empty.
             strExe = strExe.Substring(0, colon + 1)
             strCmd.AppendLine(strExe)
-            strCmd.AppendLine("cd " & mitvOlgaExe.Value.Substring(0, lastslash))
+            strCmd.AppendLine("cd " & mitvOlgaExe.Value.Substring(0, Math.Max(lastslash, 0)))
             strCmd.AppendLine(strFileName & " " & Chr(34) & mitvOlgaModelPath.Value & "\" & mitvOlgaInputFile.Value & Chr(34))
             ' The same batch file name is overwritten on every call.
             IO.File.WriteAllText(temppath & "\OlgaBatch.bat", strCmd.ToString)
@@ -99,7 +99,8 @@ Partial Public Class OLGA
         End If
 
 
-        ' The loop runs over indices 0 to UBound - 1, so the final element is never examined.
+        ' The loop runs over indices 0 to UBound - 1: the parse leaves one empty slot after the last
+        ' definition string.
         For intLine = 0 To UBound(definitionStrings) - 1
 
             If InStr(definitionStrings(intLine), keyword1) > 0 Then
@@ -107,9 +108,9 @@ Partial Public Class OLGA
                 strTmp = Left(definitionStrings(intLine), intSTART1 - 1 + shtkeylen1)
                 bFinishedScan = False
                 intEnd1 = 0
-                ' The '=' must come after the keyword on the same line. This loop only ends once
-                ' the growing substring contains one.
-                Do While Not (bFinishedScan)
+                ' The '=' must come after the keyword on the same line. This loop ends once the
+                ' growing substring contains one, or at the end of the line.
+                Do While Not (bFinishedScan) And intEnd1 <= Len(definitionStrings(intLine))
 
                     'find equal sign
                     strChar = Mid(definitionStrings(intLine), intSTART1 + shtkeylen1, intEnd1)
@@ -166,7 +167,7 @@ Partial Public Class OLGA
                     intSTART1 = InStr(definitionStrings(intLine), keyword2)
                     strTmp = Left(definitionStrings(intLine), intSTART1 - 1 + shtkeylen2)
                     intEnd1 = 0
-                    Do While Not (bFinishedScan)
+                    Do While Not (bFinishedScan) And intEnd1 <= Len(definitionStrings(intLine))
 
                         'find equal sign
 
@@ -245,7 +246,7 @@ errHandler:
 
 
         ' sourceName is matched as a substring anywhere on the line, so "SRC1" also matches a line
-        ' naming "SRC10". As above, the last element is not scanned.
+        ' naming "SRC10". As above, the last element is the empty slot the parse leaves.
         For intLine = 0 To UBound(mitfvSourceDefinitionStrings) - 1
             'find source first
             If InStr(mitfvSourceDefinitionStrings(intLine), sourceName) > 0 And InStr(mitfvSourceDefinitionStrings(intLine), "DRILLINGFLUID") > 0 Then

@@ -176,6 +176,7 @@ catch_err:
 		Dim intLoopCounter1 As Integer
 
 		Dim pirfvCurrentCB() As Double
+		Dim pobjCurrentStreams() As Object
 
 		' Both counters start at 0 and are not reset between the inlet and outlet passes. Outlet
 		' entries therefore continue the slot sequence after the inlets, matching
@@ -188,12 +189,12 @@ catch_err:
 		On Error GoTo catch_err
 
 		' The whole flow arrays are read here, edited in place, and assigned back at the end of
-		' the method.
-		If mintSourceCount > 0 Then
+		' the method. Inlet and outlet streams of either kind write into them.
+		If mintInletCount > 0 Then
 			pirfvInletMassFlows = mirfvInletMassFlows.Values
 		End If
 
-		If mintBoundaryCount > 0 Then
+		If mintOutletCount > 0 Then
 			pirfvOutletMassFlows = mirfvOutletMassFlows.Values
 		End If
 
@@ -214,11 +215,15 @@ catch_err:
 		For intLoopCounter2 = 0 To 1
 			If intLoopCounter2 = 0 Then
 				pirfvCurrentCB = mirfvInletBoundaryCB.Values 'Sets the vector to the correct item
+				pobjCurrentStreams = miofvHYSYSInlets.Objects
 			Else
 				pirfvCurrentCB = mirfvOutletSourceCB.Values 'Sets the vector to the correct item
+				pobjCurrentStreams = miofvHYSYSOutlets.Objects
 			End If
 
 			For intLoopCounter1 = 0 To UBound(pirfvCurrentCB)
+				' A row with no stream has no slot, as in the tables that fill the slots.
+				If pobjCurrentStreams(intLoopCounter1) Is Nothing Then Continue For
 				If intLoopCounter2 = 0 And pirfvCurrentCB(intLoopCounter1) = 1 Then 'Makes sure that the correct things have been added to the correct array
 
 					' Rows 0, 1 and 2 of the two-dimensional flow arrays hold gas, oil and water
@@ -250,10 +255,9 @@ catch_err:
 
 					intNumBoundsFilled = intNumBoundsFilled + 1
 
-				ElseIf intLoopCounter2 = 0 And pirfvCurrentCB(intLoopCounter1) = 0 Then 'Makes sure that the correct things have been added to the correct array
+				ElseIf intLoopCounter2 = 0 And pirfvCurrentCB(intLoopCounter1) <> 1 Then 'Makes sure that the correct things have been added to the correct array
 
-					' This branch needs an inlet flag of exactly 0. An inlet flag other than 0 or
-					' 1 matches no branch, and that stream's entries are left unchanged.
+					' Any inlet flag other than 1 is a source, as when the slots were filled.
 					pirfvInletMassFlows(0, intLoopCounter1) = mirfvSourceMassFlows.Values(OLGAphase_enum.olgaGas, intNumSoucesFilled)
 					pirfvInletMassFlows(1, intLoopCounter1) = mirfvSourceMassFlows.Values(OLGAphase_enum.olgaOil, intNumSoucesFilled)
 					pirfvInletMassFlows(2, intLoopCounter1) = mirfvSourceMassFlows.Values(OLGAphase_enum.olgaWater, intNumSoucesFilled)
@@ -282,13 +286,13 @@ catch_err:
 			Next
 		Next
 
-		' The inlet flow array is written back only when sources exist, the same condition under
+		' The inlet flow array is written back only when inlets exist, the same condition under
 		' which it was read.
-		If mintSourceCount > 0 Then
+		If mintInletCount > 0 Then
 			mirfvInletMassFlows.Values = pirfvInletMassFlows
 		End If
 
-		If mintBoundaryCount > 0 Then
+		If mintOutletCount > 0 Then
 			mirfvOutletMassFlows.Values = pirfvOutletMassFlows
 		End If
 

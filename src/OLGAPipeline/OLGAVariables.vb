@@ -3746,7 +3746,7 @@ L_ERROR:
         ' Keeps the number vbObjectError + 1001 for every failure. For an unknown code,
         ' Err.Description here is the Case Else text, so the combined text is "GetOLGAVarInfo:
         ' GetOLGAVariableInfo: Unknown OLGA Variable".
-        Err.Raise(vbObjectError + 1001, "GetOLGAVarInfo: " + Err.Description)
+        Err.Raise(vbObjectError + 1001, "HYSYS.OLGA", "GetOLGAVarInfo: " + Err.Description)
 
     End Sub
 

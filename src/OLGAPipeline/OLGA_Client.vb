@@ -284,6 +284,8 @@ Friend Class OLGA_Client
         ' The first tag whose name contains the given text supplies the unit, so the order of
         ' list_tag decides ties.
         temp = CStr((From unit In list_tag Where unit.Tag.Contains(name) Select unit.EU_Unit).FirstOrDefault())
+        ' A name that no tag contains has no unit.
+        If temp Is Nothing Then Return ""
         ' Symbols are normalised before the lookup: "°C" becomes "C" and "m³/s" becomes "m3/s".
         temp = temp.Replace("°", String.Empty)
         temp = temp.Replace("³", "3")
@@ -481,7 +483,7 @@ Friend Class OLGA_Client
         ' All tag values are read in one call, and the trend tags are then mapped onto the
         ' requested keys.
         opc_object.GetTagValues(list_tag)
-        For start_tag = 1 To list_tag.Count - 1
+        For start_tag = 0 To list_tag.Count - 1
             If (list_tag(start_tag).ClassType = "TrendType") Then
                 For Each names In stringTable
                     If (list_tag(start_tag).Tag.Contains(names)) Then
@@ -542,6 +544,7 @@ Friend Class OLGA_Client
             End If
         Next
         returnedLabels = listBucket.ToArray
+        Return True
     End Function
 
     Public Function OlgaSetEndTime(ByRef Interval As Double) As Boolean
@@ -559,7 +562,7 @@ Friend Class OLGA_Client
         clockTime = clockTime.AddSeconds(Interval)
         list_tag(ExternalClockIndex).Value = clockTime
         opc_object.SetTagValue(list_tag(ExternalClockIndex))
-
+        Return True
     End Function
 
     Public Function OlgaSimulateTime(ByRef OutputTableData As Dictionary(Of String, Double), ByRef boolWait As Boolean) As Boolean

@@ -268,13 +268,14 @@ Partial Public Class OLGA
         ' Item raises an error when no table has this title. The error is suppressed so the table
         ' is added below instead.
         On Error Resume Next
+        mtypInputTable.pdt = Nothing
         mtypInputTable.pdt = mobjContainer.SimulationCase.DataTables.Item(tblTitle)
         On Error GoTo ErrorHandler
         If mtypInputTable.pdt Is Nothing Then
             mtypInputTable.pdt = mobjContainer.SimulationCase.DataTables.Add(tblTitle)
         End If
 
-        If mtypInputTable.pdt Is Nothing Then Exit Function
+        If mtypInputTable.pdt Is Nothing Then BuildInputTable = False : Exit Function
 
         ' Transfer stays stopped while the definitions are cleared and rebuilt. It is restarted at
         ' the end, before ReadTags is taken, so the tags read back match the new definitions.
@@ -573,10 +574,12 @@ Partial Public Class OLGA
 
         Exit Function
 
-' Each failing statement is reported and skipped, and the build carries on with the next one. A
-' duplicate key in InputTableData, for example, is reported while tagIndexCounter still advances.
+' Each failing statement is reported and skipped, and the build carries on with the next one and
+' returns False. A duplicate key in InputTableData, for example, is reported while tagIndexCounter
+' still advances.
 ErrorHandler:
         ReportError("METHOD -- BuildInputTable: " & Err.Description)
+        BuildInputTable = False
         Resume Next
 
     End Function

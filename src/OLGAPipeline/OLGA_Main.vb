@@ -240,6 +240,7 @@ ErrHandler:
         Dim intConnCB As Integer
         Dim intBCount, intSCount As Short
         Dim dblConnCB() As Double
+        Dim objStreams() As Object
         Dim BoundaryMassFlows(,) As Double
         Dim SourceMassFlows(,) As Double
         Dim BoundaryDerivitives(,) As Double
@@ -262,10 +263,14 @@ ErrHandler:
             If intOstem = 0 Then
                 ' Do the Inlet Derivitives
                 dblConnCB = mirfvInletBoundaryCB.Values
+                objStreams = miofvHYSYSInlets.Objects
             Else
                 dblConnCB = mirfvOutletSourceCB.Values
+                objStreams = miofvHYSYSOutlets.Objects
             End If
             For intConnCB = 0 To UBound(dblConnCB)
+                ' A row with no stream has no slot, as in the output table.
+                If objStreams(intConnCB) Is Nothing Then Continue For
                 ' Inlet boundaries keep their sign; only the counter moves so later boundaries
                 ' keep their slot.
                 If intOstem = 0 And dblConnCB(intConnCB) = 1 Then
