@@ -147,9 +147,8 @@ Partial Public Class OLGA
                         'Do nothing
                     Else
 
-                        ' The index is boundaries plus non-drilling-fluid sources added so far. A
-                        ' skipped drilling-fluid stream leaves this slot to be overwritten by the
-                        ' next stream.
+                        ' The index is boundaries plus sources added so far. A skipped
+                        ' drilling-fluid stream's slot points at the next stream's first entry.
                         CompInputTableEntryPointers(lintTempBoundaryCount + lintTempDrillingFluid) = lintHeadIndex
 
                         lstrStreamTagName = larrOLGATags(lintLoopIndex)
