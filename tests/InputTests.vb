@@ -1,7 +1,7 @@
 Imports System.IO
 Imports Xunit
 
-'Jobs 15 to 23: the model's inputs edited in the unit, messages and status, and the unit's end
+'The model's inputs edited in the unit, messages and status, and the unit's end
 Public Class InputTests
     <Fact>
     Public Sub EditedModelInputsReachTheServerAtTheNextStep()

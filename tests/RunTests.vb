@@ -1,7 +1,7 @@
 Imports System.IO
 Imports Xunit
 
-'Jobs 10 to 14 and the client's events: dynamics, the model run alone, trends, profiles, snapshots
+'Dynamics, the client's events, the model run alone, trends, profiles and snapshots
 Public Class RunTests
     <Fact>
     Public Sub EachStepSendsTheStreamsAndBringsTheServersValuesBack()

@@ -1,7 +1,7 @@
 Imports System.IO
 Imports Xunit
 
-'Jobs 1 to 9: the unit, its case, its streams, files, server, connection, model and controllers
+'The unit, its case, its streams, files, server, connection, model and controllers
 Public Class UnitTests
     <Fact>
     Public Sub AddingTheUnitSetsItsDefaults()
