@@ -337,7 +337,7 @@ ErrHandler:
         lngIntStepCount = mirvOlgaRunInterval.Value / mdblHysysDT
 
         ' A run interval of -32767 fails the same check.
-        If mirvOlgaRunInterval.Value = -32767 Or Math.Abs(Int(lngIntStepCount) - lngIntStepCount) > 0.001 Then
+        If mirvOlgaRunInterval.Value = HYSYS.EmptyValue_enum.HEmpty Or Math.Abs(Int(lngIntStepCount) - lngIntStepCount) > 0.001 Then
             strLog = "OLGA Time step must be a multiple of the HYSYS time step"
             ReportError(strLog)
             InitializeSystem = False

@@ -383,7 +383,7 @@ ERRHANDLER:
                 trendLabels.Remove(strs(intCount))
             Else ' if not selected
                 ' Unselected entries are set to -32767 and do not keep their previous value.
-                InputData(intCount) = -32767
+                InputData(intCount) = EmptyValue_enum.HEmpty
             End If
         Next
         mirfvTrendVariableCheck.Values = TrendCheck

@@ -291,7 +291,7 @@ ErrorHandler:
         ElseIf mitvServerName.Value = "" Then
             mitvStatusMessage.Value = "Unknown OLGA Server Name"
             mirvStatusColour.Value = 42
-        ElseIf mirvPortNumber.Value = -32767 Then
+        ElseIf mirvPortNumber.Value = HYSYS.EmptyValue_enum.HEmpty Then
             mitvStatusMessage.Value = "Unknown OLGA Port Number"
             mirvStatusColour.Value = 42
         ElseIf mitvOlgaInputFile.Value = "" Then

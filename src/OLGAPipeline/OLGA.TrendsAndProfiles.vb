@@ -437,7 +437,7 @@ ErrorTrap:
           AddANewValue(ProfileComponentIndices, 0)
         Else
           AddANewText(mirfvProfileComponents, "")
-          AddANewValue(ProfileComponentIndices, -32767)
+          AddANewValue(ProfileComponentIndices, EmptyValue_enum.HEmpty)
         End If
         Exit Sub
 ErrorTrap:

@@ -434,9 +434,9 @@ MethodError:
         Dim strValue As String
         ' -32767 marks a value not found in the text. A parsed value of exactly -32767 is also
         ' treated as not found, and that property is left unchanged.
-        Dim dblTemperature As Double = -32767
-        Dim dblPressure As Double = -32767
-        Dim dblMassFlow As Double = -32767
+        Dim dblTemperature As Double = HYSYS.EmptyValue_enum.HEmpty
+        Dim dblPressure As Double = HYSYS.EmptyValue_enum.HEmpty
+        Dim dblMassFlow As Double = HYSYS.EmptyValue_enum.HEmpty
         Dim i As Short
         Dim objFluid As HYSYS.Fluid
         Dim blnMessage As Boolean
@@ -578,11 +578,11 @@ MethodError:
         'Central location to update process stream temp, pres. and massflow.
 
         objFluid = stream.DuplicateFluid
-        If dblTemperature <> -32767 Then objFluid.Temperature.SetValue(dblTemperature)
+        If dblTemperature <> HYSYS.EmptyValue_enum.HEmpty Then objFluid.Temperature.SetValue(dblTemperature)
 
-        If dblPressure <> -32767 Then objFluid.Pressure.SetValue(dblPressure)
+        If dblPressure <> HYSYS.EmptyValue_enum.HEmpty Then objFluid.Pressure.SetValue(dblPressure)
 
-        If dblMassFlow <> -32767 Then objFluid.MassFlow.SetValue(dblMassFlow)
+        If dblMassFlow <> HYSYS.EmptyValue_enum.HEmpty Then objFluid.MassFlow.SetValue(dblMassFlow)
 
         ' Only solver mode 1 writes the fluid back to the stream. In any other mode the stream is
         ' left as it is, but the history message below is still logged.

@@ -138,8 +138,8 @@ Partial Public Class OLGA
 
                         ' A stored value of -32767 is replaced by a gas fraction of 1.0 and a
                         ' water fraction of 0.0; any other stored value is kept.
-                        arIG(intSCount) = IIf(arIG(intSCount) = -32767#, 1.0#, arIG(intSCount))
-                        arIW(intSCount) = IIf(arIW(intSCount) = -32767#, 0.0#, arIW(intSCount))
+                        arIG(intSCount) = IIf(arIG(intSCount) = HYSYS.EmptyValue_enum.HEmpty, 1.0#, arIG(intSCount))
+                        arIW(intSCount) = IIf(arIW(intSCount) = HYSYS.EmptyValue_enum.HEmpty, 0.0#, arIW(intSCount))
 
                         arSP(intSCount) = miofvHYSYSInlets.Objects(i).PressureValue
                         mdblLastSPressures(intSCount) = arSP(intSCount)
@@ -157,8 +157,8 @@ Partial Public Class OLGA
                     ' outlet a source.
                     If mirfvOutletSourceCB.Values(i) = 1 Then
 
-                        arIG(intSCount) = IIf(arIG(intSCount) = -32767#, 1.0#, arIG(intSCount))
-                        arIW(intSCount) = IIf(arIW(intSCount) = -32767#, 0.0#, arIW(intSCount))
+                        arIG(intSCount) = IIf(arIG(intSCount) = HYSYS.EmptyValue_enum.HEmpty, 1.0#, arIG(intSCount))
+                        arIW(intSCount) = IIf(arIW(intSCount) = HYSYS.EmptyValue_enum.HEmpty, 0.0#, arIW(intSCount))
 
                         arSP(intSCount) = miofvHYSYSOutlets.Objects(i).PressureValue
                         mdblLastSPressures(intSCount) = arSP(intSCount)
@@ -210,8 +210,8 @@ Partial Public Class OLGA
                     If mirfvInletBoundaryCB.Values(i) = 1 Then
                         ' Every boundary built here gets type 1.0, whatever its previous type.
                         rFlows(intSCount) = 1.0#
-                        arIG(intSCount) = IIf(arIG(intSCount) = -32767#, 1.0#, arIG(intSCount))
-                        arIW(intSCount) = IIf(arIW(intSCount) = -32767#, 0.0#, arIW(intSCount))
+                        arIG(intSCount) = IIf(arIG(intSCount) = HYSYS.EmptyValue_enum.HEmpty, 1.0#, arIG(intSCount))
+                        arIW(intSCount) = IIf(arIW(intSCount) = HYSYS.EmptyValue_enum.HEmpty, 0.0#, arIW(intSCount))
                         ' Boundaries receive temperature and fractions only; pressure is copied
                         ' for sources alone.
                         rTemperatures(intSCount) = miofvHYSYSInlets.Objects(i).TemperatureValue
@@ -224,8 +224,8 @@ Partial Public Class OLGA
                 If Not miofvHYSYSOutlets.Objects(i) Is Nothing Then
                     If mirfvOutletSourceCB.Values(i) <> 1 Then
                         rFlows(intSCount) = 1.0#
-                        arIG(intSCount) = IIf(arIG(intSCount) = -32767#, 1.0#, arIG(intSCount))
-                        arIW(intSCount) = IIf(arIW(intSCount) = -32767#, 0.0#, arIW(intSCount))
+                        arIG(intSCount) = IIf(arIG(intSCount) = HYSYS.EmptyValue_enum.HEmpty, 1.0#, arIG(intSCount))
+                        arIW(intSCount) = IIf(arIW(intSCount) = HYSYS.EmptyValue_enum.HEmpty, 0.0#, arIW(intSCount))
                         rTemperatures(intSCount) = miofvHYSYSOutlets.Objects(i).TemperatureValue
                         intSCount = intSCount + 1
                     End If

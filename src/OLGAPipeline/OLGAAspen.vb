@@ -164,10 +164,10 @@ Partial Public Class OLGA
                 If Wrapper.NewStringValue <> "" And Wrapper.Index1 >= UBound(mitfvSourceLABELs.Values) Then
                     Call AddANewText(mitfvSourceLABELs, "")
                     Call AddANewText(mitfvSourceDRILLINGFLUIDLABELs, "")
-                    Call AddANewValue(mirfvSourceDrillingFluidTEMPERATUREs, CDbl(-32767))
-                    Call AddANewValue(mirfvSourceDrillingFluidDENSITYs, CDbl(-32767))
-                    Call AddANewValue(mirfvSourceDrillingFluidVISCOSITYs, CDbl(-32767))
-                    Call AddANewValue(mirfvSourceDrillingFluidMASSFLOWs, CDbl(-32767))
+                    Call AddANewValue(mirfvSourceDrillingFluidTEMPERATUREs, EmptyValue_enum.HEmpty)
+                    Call AddANewValue(mirfvSourceDrillingFluidDENSITYs, EmptyValue_enum.HEmpty)
+                    Call AddANewValue(mirfvSourceDrillingFluidVISCOSITYs, EmptyValue_enum.HEmpty)
+                    Call AddANewValue(mirfvSourceDrillingFluidMASSFLOWs, EmptyValue_enum.HEmpty)
                 ElseIf Wrapper.NewStringValue = "" And Wrapper.Index1 < UBound(mitfvSourceLABELs.Values) Then
                     ' Removal uses the same index in all six lists so they stay aligned.
                     Call RemoveAText(mitfvSourceLABELs, CShort(Wrapper.Index1))
@@ -180,7 +180,7 @@ Partial Public Class OLGA
             Case "SourceDrillingFluidDENSITYs"
                 ' Writing the -32767 value that new rows start with does not flag an update. Any
                 ' other value marks this row and the group for sending.
-                If Wrapper.NewRealValue <> -32767 Then
+                If Wrapper.NewRealValue <> EmptyValue_enum.HEmpty Then
                     mboolSourceDrillingFluidInputChanged = True
                     mboolSourceDrillingFluidUpdateReq(Wrapper.Index1) = True
                 End If
@@ -191,7 +191,7 @@ Partial Public Class OLGA
                 myState(Wrapper.Index1) = HYSYS.VariableStatus_enum.vsSpecified
                 mirfvSourceDrillingFluidDENSITYs.SetModifyState(myState)
             Case "SourceDrillingFluidVISCOSITYs"
-                If Wrapper.NewRealValue <> -32767 Then
+                If Wrapper.NewRealValue <> EmptyValue_enum.HEmpty Then
                     mboolSourceDrillingFluidInputChanged = True
                     mboolSourceDrillingFluidUpdateReq(Wrapper.Index1) = True
                 End If
@@ -200,7 +200,7 @@ Partial Public Class OLGA
                 myState(Wrapper.Index1) = HYSYS.VariableStatus_enum.vsSpecified
                 mirfvSourceDrillingFluidVISCOSITYs.SetModifyState(myState)
             Case "SourceDrillingFluidTEMPERATUREs"
-                If Wrapper.NewRealValue <> -32767 Then
+                If Wrapper.NewRealValue <> EmptyValue_enum.HEmpty Then
                     mboolSourceDrillingFluidInputChanged = True
                     mboolSourceDrillingFluidUpdateReq(Wrapper.Index1) = True
                 End If
@@ -209,7 +209,7 @@ Partial Public Class OLGA
                 myState(Wrapper.Index1) = HYSYS.VariableStatus_enum.vsSpecified
                 mirfvSourceDrillingFluidTEMPERATUREs.SetModifyState(myState)
             Case "SourceDrillingFluidMASSFLOWs"
-                If Wrapper.NewRealValue <> -32767 Then
+                If Wrapper.NewRealValue <> EmptyValue_enum.HEmpty Then
                     mboolSourceDrillingFluidInputChanged = True
                     mboolSourceDrillingFluidUpdateReq(Wrapper.Index1) = True
                 End If
@@ -220,7 +220,7 @@ Partial Public Class OLGA
             Case "WellResevoirPRESSUREs"
                 ' Same pattern as the drilling-fluid inputs: -32767 does not flag an update, and
                 ' the cell is always marked specified.
-                If Wrapper.NewRealValue <> -32767 Then
+                If Wrapper.NewRealValue <> EmptyValue_enum.HEmpty Then
                     mboolWellResevoirInputChanged = True
                     mboolWellResevoirUpdateReq(Wrapper.Index1) = True
                 End If
@@ -229,7 +229,7 @@ Partial Public Class OLGA
                 myState(Wrapper.Index1) = HYSYS.VariableStatus_enum.vsSpecified
                 mirfvWellResevoirPRESSUREs.SetModifyState(myState)
             Case "WellResevoirTEMPERATUREs"
-                If Wrapper.NewRealValue <> -32767 Then
+                If Wrapper.NewRealValue <> EmptyValue_enum.HEmpty Then
                     mboolWellResevoirInputChanged = True
                     mboolWellResevoirUpdateReq(Wrapper.Index1) = True
                 End If
@@ -238,7 +238,7 @@ Partial Public Class OLGA
                 myState(Wrapper.Index1) = HYSYS.VariableStatus_enum.vsSpecified
                 mirfvWellResevoirTEMPERATUREs.SetModifyState(myState)
             Case "WellResevoirGORSTs"
-                If Wrapper.NewRealValue <> -32767 Then
+                If Wrapper.NewRealValue <> EmptyValue_enum.HEmpty Then
                     mboolWellResevoirInputChanged = True
                     mboolWellResevoirUpdateReq(Wrapper.Index1) = True
                 End If
@@ -247,7 +247,7 @@ Partial Public Class OLGA
                 myState(Wrapper.Index1) = HYSYS.VariableStatus_enum.vsSpecified
                 mirfvWellResevoirGORSTs.SetModifyState(myState)
             Case "WellResevoirWATERCUTs"
-                If Wrapper.NewRealValue <> -32767 Then
+                If Wrapper.NewRealValue <> EmptyValue_enum.HEmpty Then
                     mboolWellResevoirInputChanged = True
                     mboolWellResevoirUpdateReq(Wrapper.Index1) = True
                 End If
@@ -256,7 +256,7 @@ Partial Public Class OLGA
                 myState(Wrapper.Index1) = HYSYS.VariableStatus_enum.vsSpecified
                 mirfvWellResevoirWATERCUTs.SetModifyState(myState)
             Case "WellResevoirPRODIs"
-                If Wrapper.NewRealValue <> -32767 Then
+                If Wrapper.NewRealValue <> EmptyValue_enum.HEmpty Then
                     mboolWellResevoirInputChanged = True
                     mboolWellResevoirUpdateReq(Wrapper.Index1) = True
                 End If
@@ -268,7 +268,7 @@ Partial Public Class OLGA
             Case "HeatTransferTAMBIENTs"
                 ' Same pattern for heat transfer inputs. The flags are collected here, and nothing
                 ' is sent from this handler.
-                If Wrapper.NewRealValue <> -32767 Then
+                If Wrapper.NewRealValue <> EmptyValue_enum.HEmpty Then
                     mboolHeatTransferInputChanged = True
                     mboolHeatTransferUpdateReq(Wrapper.Index1) = True
                 End If
@@ -277,7 +277,7 @@ Partial Public Class OLGA
                 myState(Wrapper.Index1) = HYSYS.VariableStatus_enum.vsSpecified
                 mirfvHeatTransferTAMBIENTs.SetModifyState(myState)
             Case "HeatTransferINTAMBIENTs"
-                If Wrapper.NewRealValue <> -32767 Then
+                If Wrapper.NewRealValue <> EmptyValue_enum.HEmpty Then
                     mboolHeatTransferInputChanged = True
                     mboolHeatTransferUpdateReq(Wrapper.Index1) = True
                 End If
@@ -286,7 +286,7 @@ Partial Public Class OLGA
                 myState(Wrapper.Index1) = HYSYS.VariableStatus_enum.vsSpecified
                 mirfvHeatTransferINTAMBIENTs.SetModifyState(myState)
             Case "HeatTransferOUTTAMBIENTs"
-                If Wrapper.NewRealValue <> -32767 Then
+                If Wrapper.NewRealValue <> EmptyValue_enum.HEmpty Then
                     mboolHeatTransferInputChanged = True
                     mboolHeatTransferUpdateReq(Wrapper.Index1) = True
                 End If

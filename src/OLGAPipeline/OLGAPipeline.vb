@@ -243,7 +243,7 @@ Partial Public Class OLGA
                 ElseIf Wrapper.NewRealValue = 0 Then
                     ' Unchecking stores -32767 in the row's trend value, the value the other
                     ' checks here treat as empty.
-                    mirfvTRValues.Variables(Wrapper.Index1).Value = -32767
+                    mirfvTRValues.Variables(Wrapper.Index1).Value = HYSYS.EmptyValue_enum.HEmpty
                     mirfvTrendVariableCheck.Variables(Wrapper.Index1).Value = 0
                     ' Read again after clearing this row, so the scan counts only the rows still
                     ' checked.
@@ -277,7 +277,7 @@ Partial Public Class OLGA
                     Exit Function
                 End If
                 ' A row holding -32767 refuses every change to its box.
-                If mirfvPlugCheckBoxes.Values(Wrapper.Index1) = -32767 Then
+                If mirfvPlugCheckBoxes.Values(Wrapper.Index1) = HYSYS.EmptyValue_enum.HEmpty Then
                     VariableChanging = False
                 End If
                 Exit Function
@@ -370,10 +370,10 @@ Partial Public Class OLGA
                         ' its four properties holds a value, with -32767 counting as empty.
                         ' Answering No keeps the old label.
                         If mitfvSourceDRILLINGFLUIDLABELs.Values(Wrapper.Index1) <> "" Or
-                            mirfvSourceDrillingFluidDENSITYs.Values(Wrapper.Index1) <> -32767 Or
-                            mirfvSourceDrillingFluidVISCOSITYs.Values(Wrapper.Index1) <> -32767 Or
-                            mirfvSourceDrillingFluidTEMPERATUREs.Values(Wrapper.Index1) <> -32767 Or
-                            mirfvSourceDrillingFluidMASSFLOWs.Values(Wrapper.Index1) <> -32767 Then
+                            mirfvSourceDrillingFluidDENSITYs.Values(Wrapper.Index1) <> HYSYS.EmptyValue_enum.HEmpty Or
+                            mirfvSourceDrillingFluidVISCOSITYs.Values(Wrapper.Index1) <> HYSYS.EmptyValue_enum.HEmpty Or
+                            mirfvSourceDrillingFluidTEMPERATUREs.Values(Wrapper.Index1) <> HYSYS.EmptyValue_enum.HEmpty Or
+                            mirfvSourceDrillingFluidMASSFLOWs.Values(Wrapper.Index1) <> HYSYS.EmptyValue_enum.HEmpty Then
 
                             Dim intAnswer = MsgBox("This will remove all property values from this row. Proceed?", MsgBoxStyle.YesNo, "")
 
@@ -396,7 +396,7 @@ Partial Public Class OLGA
                 End If
                 ' -32767 and -32768 are refused as typed values, so neither can be entered into a
                 ' property cell.
-                If (Wrapper.NewRealValue = -32767) Or (Wrapper.NewRealValue = -32768) Then
+                If (Wrapper.NewRealValue = HYSYS.EmptyValue_enum.HEmpty) Or (Wrapper.NewRealValue = -32768) Then
                     VariableChanging = False
                     Exit Function
                 End If
@@ -430,7 +430,7 @@ Partial Public Class OLGA
                     MsgBox("Please Load OLGA Input (.inp) File First")
                     Exit Function
                 End If
-                If (Wrapper.NewRealValue = -32767) Or (Wrapper.NewRealValue = -32768) Then
+                If (Wrapper.NewRealValue = HYSYS.EmptyValue_enum.HEmpty) Or (Wrapper.NewRealValue = -32768) Then
                     VariableChanging = False
                     Exit Function
                 End If
@@ -463,7 +463,7 @@ Partial Public Class OLGA
                     MsgBox("Please Load OLGA Input (.inp) File First")
                     Exit Function
                 End If
-                If (Wrapper.NewRealValue = -32767) Or (Wrapper.NewRealValue = -32768) Then
+                If (Wrapper.NewRealValue = HYSYS.EmptyValue_enum.HEmpty) Or (Wrapper.NewRealValue = -32768) Then
                     VariableChanging = False
                     Exit Function
                 End If
@@ -496,7 +496,7 @@ Partial Public Class OLGA
                     MsgBox("Please Load OLGA Input (.inp) File First")
                     Exit Function
                 End If
-                If (Wrapper.NewRealValue = -32767) Or (Wrapper.NewRealValue = -32768) Then
+                If (Wrapper.NewRealValue = HYSYS.EmptyValue_enum.HEmpty) Or (Wrapper.NewRealValue = -32768) Then
                     VariableChanging = False
                     Exit Function
                 End If
@@ -529,7 +529,7 @@ Partial Public Class OLGA
                     MsgBox("Please Load OLGA Input (.inp) File First")
                     Exit Function
                 End If
-                If (Wrapper.NewRealValue = -32767) Or (Wrapper.NewRealValue = -32768) Then
+                If (Wrapper.NewRealValue = HYSYS.EmptyValue_enum.HEmpty) Or (Wrapper.NewRealValue = -32768) Then
                     VariableChanging = False
                     Exit Function
                 End If
@@ -555,9 +555,9 @@ Partial Public Class OLGA
                 Else
                     ' Clearing the well label asks first when any of the row's five reservoir
                     ' values is not -32767. Answering No keeps the old label.
-                    If (Not (mirfvWellResevoirPRESSUREs.Values(Wrapper.Index1) = -32767)) Or (Not (mirfvWellResevoirTEMPERATUREs.Values(Wrapper.Index1) = -32767)) Or
-                        (Not (mirfvWellResevoirGORSTs.Values(Wrapper.Index1) = -32767)) Or (Not (mirfvWellResevoirWATERCUTs.Values(Wrapper.Index1) = -32767)) Or
-                        (Not (mirfvWellResevoirPRODIs.Values(Wrapper.Index1) = -32767)) Then
+                    If (Not (mirfvWellResevoirPRESSUREs.Values(Wrapper.Index1) = HYSYS.EmptyValue_enum.HEmpty)) Or (Not (mirfvWellResevoirTEMPERATUREs.Values(Wrapper.Index1) = HYSYS.EmptyValue_enum.HEmpty)) Or
+                        (Not (mirfvWellResevoirGORSTs.Values(Wrapper.Index1) = HYSYS.EmptyValue_enum.HEmpty)) Or (Not (mirfvWellResevoirWATERCUTs.Values(Wrapper.Index1) = HYSYS.EmptyValue_enum.HEmpty)) Or
+                        (Not (mirfvWellResevoirPRODIs.Values(Wrapper.Index1) = HYSYS.EmptyValue_enum.HEmpty)) Then
                         Dim intAnswer = MsgBox("This will remove all property values from this row. Proceed?", MsgBoxStyle.YesNo, "")
 
                         If intAnswer = vbNo Then
@@ -574,7 +574,7 @@ Partial Public Class OLGA
                     MsgBox("Please Load OLGA Input (.inp) File First")
                     Exit Function
                 End If
-                If (Wrapper.NewRealValue = -32767) Or (Wrapper.NewRealValue = -32768) Then
+                If (Wrapper.NewRealValue = HYSYS.EmptyValue_enum.HEmpty) Or (Wrapper.NewRealValue = -32768) Then
                     VariableChanging = False
                     Exit Function
                 End If
@@ -603,7 +603,7 @@ Partial Public Class OLGA
                     MsgBox("Please Load OLGA Input (.inp) File First")
                     Exit Function
                 End If
-                If (Wrapper.NewRealValue = -32767) Or (Wrapper.NewRealValue = -32768) Then
+                If (Wrapper.NewRealValue = HYSYS.EmptyValue_enum.HEmpty) Or (Wrapper.NewRealValue = -32768) Then
                     VariableChanging = False
                     Exit Function
                 End If
@@ -628,7 +628,7 @@ Partial Public Class OLGA
                     MsgBox("Please Load OLGA Input (.inp) File First")
                     Exit Function
                 End If
-                If (Wrapper.NewRealValue = -32767) Or (Wrapper.NewRealValue = -32768) Then
+                If (Wrapper.NewRealValue = HYSYS.EmptyValue_enum.HEmpty) Or (Wrapper.NewRealValue = -32768) Then
                     VariableChanging = False
                     Exit Function
                 End If
@@ -653,7 +653,7 @@ Partial Public Class OLGA
                     MsgBox("Please Load OLGA Input (.inp) File First")
                     Exit Function
                 End If
-                If (Wrapper.NewRealValue = -32767) Or (Wrapper.NewRealValue = -32768) Then
+                If (Wrapper.NewRealValue = HYSYS.EmptyValue_enum.HEmpty) Or (Wrapper.NewRealValue = -32768) Then
                     VariableChanging = False
                     Exit Function
                 End If
@@ -678,7 +678,7 @@ Partial Public Class OLGA
                     MsgBox("Please Load OLGA Input (.inp) File First")
                     Exit Function
                 End If
-                If (Wrapper.NewRealValue = -32767) Or (Wrapper.NewRealValue = -32768) Then
+                If (Wrapper.NewRealValue = HYSYS.EmptyValue_enum.HEmpty) Or (Wrapper.NewRealValue = -32768) Then
                     VariableChanging = False
                     Exit Function
                 End If
@@ -705,7 +705,7 @@ Partial Public Class OLGA
                 End If
                 ' Only the two listed values are refused here. Unlike the source and well columns,
                 ' an unchanged value is accepted.
-                If (Wrapper.NewRealValue = -32767) Or (Wrapper.NewRealValue = -32768) Then
+                If (Wrapper.NewRealValue = HYSYS.EmptyValue_enum.HEmpty) Or (Wrapper.NewRealValue = -32768) Then
                     VariableChanging = False
                 End If
                 Exit Function
@@ -716,7 +716,7 @@ Partial Public Class OLGA
                     MsgBox("Please Load OLGA Input (.inp) File First")
                     Exit Function
                 End If
-                If (Wrapper.NewRealValue = -32767) Or (Wrapper.NewRealValue = -32768) Then
+                If (Wrapper.NewRealValue = HYSYS.EmptyValue_enum.HEmpty) Or (Wrapper.NewRealValue = -32768) Then
                     VariableChanging = False
                 End If
                 Exit Function
@@ -727,7 +727,7 @@ Partial Public Class OLGA
                     MsgBox("Please Load OLGA Input (.inp) File First")
                     Exit Function
                 End If
-                If (Wrapper.NewRealValue = -32767) Or (Wrapper.NewRealValue = -32768) Then
+                If (Wrapper.NewRealValue = HYSYS.EmptyValue_enum.HEmpty) Or (Wrapper.NewRealValue = -32768) Then
                     VariableChanging = False
                 End If
                 Exit Function
@@ -792,7 +792,7 @@ Partial Public Class OLGA
             Case "MsgCompSelFormClosed"
                 ' -32767 means nothing was chosen. It is replaced by 0 so that the first component
                 ' is used and the name lookup gets a valid index.
-                If mirfvSelectedComponent.Value = -32767 Then mirfvSelectedComponent.Value = 0
+                If mirfvSelectedComponent.Value = HYSYS.EmptyValue_enum.HEmpty Then mirfvSelectedComponent.Value = 0
                 If ComponentSelectionFor = SelectionView_enum.ForProfile Then
                     Dim lstProfileComponents As Object
                     lstProfileComponents = mirfvProfileComponents.Values
@@ -818,7 +818,7 @@ Partial Public Class OLGA
                 If BranchViewFor = SelectionView_enum.ForProfile Then
                     ' -32767 means nothing was chosen. It is replaced by 0 so the branch lookup
                     ' gets a valid index.
-                    If mirfvSelectedBranch.Value = -32767 Then mirfvSelectedBranch.Value = 0
+                    If mirfvSelectedBranch.Value = HYSYS.EmptyValue_enum.HEmpty Then mirfvSelectedBranch.Value = 0
                     Dim selBranchLabel As String = CType(mitfvBranchNames.Values(mirfvSelectedBranch.Value), String)
                     AddANewText(mitfvPRBranches, selBranchLabel)
                 End If
@@ -829,7 +829,7 @@ Partial Public Class OLGA
 
             Case "msgPositionsViewClose"
                 If PositionViewFor = SelectionView_enum.ForTrend Then
-                    If mirfvSelectedPosition.Value = -32767 Then mirfvSelectedPosition.Value = 0
+                    If mirfvSelectedPosition.Value = HYSYS.EmptyValue_enum.HEmpty Then mirfvSelectedPosition.Value = 0
                     ' Int truncates the stored real before it is used as an index. For example,
                     ' 2.9 picks entry 2.
                     Dim selPositionLabel As String = CType(mitfvTRPositionNames.Values(Convert.ToInt32(Int(mirfvSelectedPosition.Value))), String)

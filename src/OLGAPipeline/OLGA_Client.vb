@@ -512,7 +512,7 @@ Friend Class OLGA_Client
                     ' Keys match by substring, so one key is written to every input tag whose name
                     ' contains it. Entries equal to -32767 are never written, which leaves those
                     ' tags at their current server value.
-                    If (list_tag(start_tag).Tag.Contains(names) And Not (InputDataTable(names) = -32767)) Then
+                    If (list_tag(start_tag).Tag.Contains(names) And Not (InputDataTable(names) = HYSYS.EmptyValue_enum.HEmpty)) Then
                         list_tag(start_tag).Value = InputDataTable(names)
                         opc_object.SetTagValue(list_tag(start_tag))
                     End If
