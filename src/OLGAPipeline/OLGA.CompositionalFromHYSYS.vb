@@ -18,7 +18,7 @@ Partial Public Class OLGA
 		On Error GoTo catch_err
 
 		Dim intSetCount As Integer 'Comp Fraction set counter
-		Dim intThing As Integer 'Loop counter
+		Dim intStream As Integer 'Loop counter
 
 		Dim infoArray() As Object
 		Dim intLoopCounter As Short
@@ -41,21 +41,21 @@ Partial Public Class OLGA
 			' intSetCount is shared by the inlet and outlet loops. Boundary slots therefore hold
 			' inlet boundaries first, then outlet boundaries. Update_OLGA_MassFlow_For_View reads
 			' boundary flows back in that same order.
-			For intThing = 0 To UBound(miofvHYSYSInlets.Objects)
+			For intStream = 0 To UBound(miofvHYSYSInlets.Objects)
 				' Unconnected streams are skipped and take no slot, so a slot index counts only
 				' connected streams.
-				If miofvHYSYSInlets.Objects(intThing) IsNot Nothing Then
+				If miofvHYSYSInlets.Objects(intStream) IsNot Nothing Then
 
 					' A value of 1 marks an inlet as a boundary. Any other value makes it a source
 					' in the source loop below.
-					If mirfvInletBoundaryCB.Values(intThing) = 1 Then
+					If mirfvInletBoundaryCB.Values(intStream) = 1 Then
 						mirfvBoundaryGasFracEq.Variables(intSetCount) = 1
 						mirfvBoundaryOilFracEq.Variables(intSetCount) = 1
 						mirfvBoundaryH2OFracEq.Variables(intSetCount) = 1
 						mirfvBoundaryMassMol.Variables(intSetCount) = 2
 						mirfvBoundaryFeedFrac.Variables(intSetCount) = 1
 
-						infoArray = miofvHYSYSInlets.Objects(intThing).ComponentMolarFraction.Values()
+						infoArray = miofvHYSYSInlets.Objects(intStream).ComponentMolarFraction.Values()
 
 						' infoArray is indexed by component, so the stream must report at least
 						' mirfvComponentCount.Value molar fractions.
@@ -71,17 +71,17 @@ Partial Public Class OLGA
 
 			' The outlet test is the reverse of the inlet test: an outlet with a value other than
 			' 1 is a boundary, and an outlet with 1 is a source.
-			For intThing = 0 To UBound(miofvHYSYSOutlets.Objects)
-				If miofvHYSYSOutlets.Objects(intThing) IsNot Nothing Then
+			For intStream = 0 To UBound(miofvHYSYSOutlets.Objects)
+				If miofvHYSYSOutlets.Objects(intStream) IsNot Nothing Then
 
-					If mirfvOutletSourceCB.Values(intThing) <> 1 Then
+					If mirfvOutletSourceCB.Values(intStream) <> 1 Then
 						mirfvBoundaryGasFracEq.Variables(intSetCount) = 1
 						mirfvBoundaryOilFracEq.Variables(intSetCount) = 1
 						mirfvBoundaryH2OFracEq.Variables(intSetCount) = 1
 						mirfvBoundaryMassMol.Variables(intSetCount) = 2
 						mirfvBoundaryFeedFrac.Variables(intSetCount) = 1
 
-						infoArray = miofvHYSYSOutlets.Objects(intThing).ComponentMolarFraction.Values()
+						infoArray = miofvHYSYSOutlets.Objects(intStream).ComponentMolarFraction.Values()
 
 						For intLoopCounter = 0 To (mirfvComponentCount.Value - 1)
 							mirfvBoundaryMoleFracs.Variables(intLoopCounter, intSetCount) = infoArray(intLoopCounter)
@@ -114,17 +114,17 @@ Partial Public Class OLGA
 			' inlet 0 in slot 0 and outlet 0 in slot 1. They give sources inlet 1 in slot 0 and
 			' outlet 1 in slot 1.
 			intSetCount = 0 'A loop happens here so that all volume fractions can be easily imported regardless of how many there are in HYSYS.
-			For intThing = 0 To UBound(miofvHYSYSInlets.Objects)
-				If miofvHYSYSInlets.Objects(intThing) IsNot Nothing Then
+			For intStream = 0 To UBound(miofvHYSYSInlets.Objects)
+				If miofvHYSYSInlets.Objects(intStream) IsNot Nothing Then
 
-					If mirfvInletBoundaryCB.Values(intThing) <> 1 Then
+					If mirfvInletBoundaryCB.Values(intStream) <> 1 Then
 						mirfvSourceGasFracEq.Variables(intSetCount) = 1
 						mirfvSourceOilFracEq.Variables(intSetCount) = 1
 						mirfvSourceH2OFracEq.Variables(intSetCount) = 1
 						mirfvSourceMassMol.Variables(intSetCount) = 2
 						mirfvSourceFeedFlow.Variables(intSetCount) = 1
 
-						infoArray = miofvHYSYSInlets.Objects(intThing).ComponentMolarFraction.Values()
+						infoArray = miofvHYSYSInlets.Objects(intStream).ComponentMolarFraction.Values()
 
 						For intLoopCounter = 0 To (mirfvComponentCount.Value - 1)
 							mirfvSourceMoleFracs.Variables(intLoopCounter, intSetCount) = infoArray(intLoopCounter)
@@ -136,17 +136,17 @@ Partial Public Class OLGA
 				End If
 			Next
 
-			For intThing = 0 To UBound(miofvHYSYSOutlets.Objects)
-				If miofvHYSYSOutlets.Objects(intThing) IsNot Nothing Then
+			For intStream = 0 To UBound(miofvHYSYSOutlets.Objects)
+				If miofvHYSYSOutlets.Objects(intStream) IsNot Nothing Then
 
-					If mirfvOutletSourceCB.Values(intThing) = 1 Then
+					If mirfvOutletSourceCB.Values(intStream) = 1 Then
 						mirfvSourceGasFracEq.Variables(intSetCount) = 1
 						mirfvSourceOilFracEq.Variables(intSetCount) = 1
 						mirfvSourceH2OFracEq.Variables(intSetCount) = 1
 						mirfvSourceMassMol.Variables(intSetCount) = 2
 						mirfvSourceFeedFlow.Variables(intSetCount) = 1
 
-						infoArray = miofvHYSYSOutlets.Objects(intThing).ComponentMolarFraction.Values()
+						infoArray = miofvHYSYSOutlets.Objects(intStream).ComponentMolarFraction.Values()
 
 						For intLoopCounter = 0 To (mirfvComponentCount.Value - 1)
 							mirfvSourceMoleFracs.Variables(intLoopCounter, intSetCount) = infoArray(intLoopCounter)

@@ -458,7 +458,7 @@ ErrHandler:
     Private Function LoadSnapShot() As Boolean
         On Error GoTo ErrHandler
 
-        Dim c1 As New Scripting.FileSystemObject
+        Dim objFSO As New Scripting.FileSystemObject
         Dim strLog As String
 
         LoadSnapShot = False
@@ -470,7 +470,7 @@ ErrHandler:
 
         ' Existence is checked here with the full path, while LoadSnap is given only the file
         ' name.
-        If Not c1.FileExists(mitvOlgaModelPath.Value & "\" & mitvOlgaSnapshotFile.Value) Then
+        If Not objFSO.FileExists(mitvOlgaModelPath.Value & "\" & mitvOlgaSnapshotFile.Value) Then
             strLog = "The OLGA Snapshot file (" & mitvOlgaModelPath.Value & "\" & mitvOlgaSnapshotFile.Value & ") does not exist (at least as seen from this computer)."
             ReportError(strLog)
         ElseIf Not WaitForOLGAToCompleteIntegration() Then

@@ -21,9 +21,9 @@ Partial Public Class OLGA
     ''' </summary>
     Public Sub FixUpTheEnums()
 
-        Dim poySSD As OLGAVariables.typOlgaVarInfo
-        poyssd.unit = ""
-        poyssd.varTag = ""
+        Dim typVarInfo As OLGAVariables.typOlgaVarInfo
+        typVarInfo.unit = ""
+        typVarInfo.varTag = ""
         ' Any error jumps to ErrHandler and ends the whole method. This includes the Err.Raise for
         ' an unknown code. For the pass that fails, and for the profile pass if the trend pass
         ' fails, the write-back lines are never reached.
@@ -330,8 +330,8 @@ Partial Public Class OLGA
 
                 ' The type lookup runs after the code is replaced, so the type always belongs to
                 ' the new code and never to the old one.
-                Call OLGAVariables.GetOLGAVariableInfo(aryCurrentScalarSel(intCountEnum2), poySSD)
-                aryCurrentScalarType(intCountEnum2) = poyssd.type 'Type
+                Call OLGAVariables.GetOLGAVariableInfo(aryCurrentScalarSel(intCountEnum2), typVarInfo)
+                aryCurrentScalarType(intCountEnum2) = typVarInfo.type 'Type
 
             Next intCountEnum2
 

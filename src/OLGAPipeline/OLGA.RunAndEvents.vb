@@ -236,7 +236,6 @@ ErrHand:
             On Error GoTo ErrHand
 
             Dim Time As Double
-            Dim JunkControllerReductions As Boolean
 
             'HYSYS cannot run OLGA if it is holding the link, so assure
             'we are not running normally when the user wants to run OLGA on its own
@@ -261,16 +260,14 @@ ErrHand:
             mboolRunOLGAStandalone = True
 
             'Initialize links for if the OLGA EndTime is reset, the SimTime is also reset.
-            JunkControllerReductions = False
             ' mboolRunOLGAStandalone is already True here, so the FinishRunOlga handler treats the
             ' coming step as standalone and copies its outputs back. That handler clears the flag,
             ' and so does a run that fails to start.
-            If InitializeSystem(JunkControllerReductions) = False Then mboolRunOLGAStandalone = False : Exit Sub
+            If InitializeSystem(False) = False Then mboolRunOLGAStandalone = False : Exit Sub
 
             'Step To The end of the simulation: StepOLGA moves the clock by the time left
             Time = mirvOlgaEndTime.Value - mirvOlgaSimTime.Value
-            JunkControllerReductions = False
-            StepOLGA(Time, JunkControllerReductions)
+            StepOLGA(Time, False)
             WaitForOLGAToCompleteIntegration()
 
             Exit Sub
@@ -660,19 +657,11 @@ ErrHand:
             'In this default version, calls are made to react streams in the plug using the default
             'HYSYS Enthalpy Method and standard Flash calls.
             '------------------------------------------------------------------------------------------
-            Dim cmvNulVststuses() As Integer
-            Dim cmvVaVststuses() As Single
             Dim currentplugname As String
 
             Dim Plugs() As Double
 
             On Error GoTo ErrHand
-
-            ReDim cmvNulVststuses(0)
-            cmvNulVststuses(0) = 1
-
-            ReDim cmvVaVststuses(0)
-            cmvVaVststuses(0) = 1.0#
 
             Plugs = mirfvPlugCheckBoxes.Values
             Dim PlugLabels() As String = mitfvPlugLABELs.Values
@@ -740,8 +729,8 @@ ErrHand:
             'This method allows the user to pass a new input position to the OLGASS server, i.e. step the model.
             '------------------------------------------------------------------------------------------
 
-            Dim LocalRnbkStringVariable As HYSYS.InternalTextVariable
-            Dim LocalRnbkRealVariable As HYSYS.InternalRealVariable
+            Dim itvPosition As HYSYS.InternalTextVariable
+            Dim irvPosSection As HYSYS.InternalRealVariable
             Dim intPosSection As Short
             Dim strBuff As String
 
@@ -753,23 +742,23 @@ ErrHand:
 
             'Then pass position data to OLGA Client.
             'Labels, pipe and branch name are customer entered Tags.
-            LocalRnbkStringVariable = mobjContainer.FindVariable("PosLabel").Variable
-            strBuff = "POSITION LABEL= " & LocalRnbkStringVariable.Value
+            itvPosition = mobjContainer.FindVariable("PosLabel").Variable
+            strBuff = "POSITION LABEL= " & itvPosition.Value
 
             'Load Branch and Pipe Name
-            LocalRnbkStringVariable = mobjContainer.FindVariable("PosBranch").Variable
-            strBuff = strBuff & ", BRANCH = " & LocalRnbkStringVariable.Value
+            itvPosition = mobjContainer.FindVariable("PosBranch").Variable
+            strBuff = strBuff & ", BRANCH = " & itvPosition.Value
 
             'Load Pipe name
-            LocalRnbkStringVariable = mobjContainer.FindVariable("PosPipe").Variable
-            strBuff = strBuff & ", PIPE = " & LocalRnbkStringVariable.Value
+            itvPosition = mobjContainer.FindVariable("PosPipe").Variable
+            strBuff = strBuff & ", PIPE = " & itvPosition.Value
 
             'Load Section Number as whole number, turn off scientific notation
-            LocalRnbkRealVariable = mobjContainer.FindVariable("PosSection").Variable
+            irvPosSection = mobjContainer.FindVariable("PosSection").Variable
             ' Assigning the real value to a Short rounds it to the nearest whole number, with
             ' halves going to the even neighbour: 2.5 gives 2 and 3.7 gives 4. A value outside the
             ' Short range raises an overflow, which the error handler reports.
-            intPosSection = LocalRnbkRealVariable.Value
+            intPosSection = irvPosSection.Value
             strBuff = strBuff & ", Section = " & intPosSection & " "
 
             CheckPositions(True)

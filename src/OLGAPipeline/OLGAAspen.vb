@@ -32,8 +32,7 @@ Partial Public Class OLGA
         Dim strIsValid As String
         Dim strFilePath As String
         Dim strDefExt As String
-        Dim strTar As String
-        Dim initsenario As Object
+        Dim strTypedPath As String
         Dim selection As Boolean
 
 
@@ -561,8 +560,8 @@ Partial Public Class OLGA
                     strFilePath = mobjContainer.SimulationCase.Path
                 End If
 
-                Dim strFilter As Object = "Program Files (*.exe)|*.exe"
-                strOlgaExe = modFileUsage.SelectFile(CStr(strFilter), strFilePath)
+                Dim strFilter As String = "Program Files (*.exe)|*.exe"
+                strOlgaExe = modFileUsage.SelectFile(strFilter, strFilePath)
 
                 ' SelectFile returns the text "false" when no file was chosen. The stored value is
                 ' then left unchanged.
@@ -573,7 +572,7 @@ Partial Public Class OLGA
                 fso = New Scripting.FileSystemObject
 
                 ' fill dialog box vars
-                Dim strFilter As Object = "Olga Input Files (*.genkey; *.geninp)|*.genkey;*.geninp|Key File (*.key)|*.key|All Files (*.*)|*.*"
+                Dim strFilter As String = "Olga Input Files (*.genkey; *.geninp)|*.genkey;*.geninp|Key File (*.key)|*.key|All Files (*.*)|*.*"
 
                 If fso.FolderExists(mitvOlgaModelPath.Value) Then
                     strFilePath = mitvOlgaModelPath.Value
@@ -582,7 +581,7 @@ Partial Public Class OLGA
                 End If
 
                 ' get file
-                strOlgaInputFile = modFileUsage.SelectFile(CStr(strFilter), strFilePath)
+                strOlgaInputFile = modFileUsage.SelectFile(strFilter, strFilePath)
                 ' As above, "false" means no file was chosen.
                 If strOlgaInputFile = "false" Then Exit Sub
 
@@ -594,21 +593,21 @@ Partial Public Class OLGA
 
             Case "InputFile"
 
-                ' The typed value is kept in strTar, and the field is set back to mstrTemp. The
+                ' The typed value is kept in strTypedPath, and the field is set back to mstrTemp. The
                 ' typed path then reaches the field only through CheckOLGAModelPath.
-                strTar = mitvOlgaInputFile.Value
+                strTypedPath = mitvOlgaInputFile.Value
 
                 mitvOlgaInputFile.Value = mstrTemp
 
                 ' True marks the path as an input file. The snapshot case passes False.
-                Call CheckOLGAModelPath(strTar, True)
+                Call CheckOLGAModelPath(strTypedPath, True)
 
             Case "msgSelectSnapFilePath"
                 Dim strSnapFile As String
                 fso = New Scripting.FileSystemObject
 
                 ' fill dialog box vars
-                Dim strFilter As Object = "Olgalink Snapshot Files (*.snp)|*.snp"
+                Dim strFilter As String = "Olgalink Snapshot Files (*.snp)|*.snp"
 
                 If fso.FolderExists(mitvOlgaModelPath.Value) Then
                     strFilePath = mitvOlgaModelPath.Value
@@ -617,7 +616,7 @@ Partial Public Class OLGA
                 End If
 
                 ' get file
-                strSnapFile = modFileUsage.SelectFile(CStr(strFilter), strFilePath)
+                strSnapFile = modFileUsage.SelectFile(strFilter, strFilePath)
 
                 If strSnapFile = "false" Then Exit Sub
 
@@ -629,11 +628,11 @@ Partial Public Class OLGA
             Case "SnapshotFile"
 
                 ' Same handling as InputFile, for the snapshot path.
-                strTar = mitvOlgaSnapshotFile.Value
+                strTypedPath = mitvOlgaSnapshotFile.Value
 
                 mitvOlgaSnapshotFile.Value = mstrTemp
 
-                Call CheckOLGAModelPath(strTar, False)
+                Call CheckOLGAModelPath(strTypedPath, False)
 
             Case "StartServer"
                 Call StartServer()
@@ -721,23 +720,23 @@ Partial Public Class OLGA
             Case "msgPositionMatrixChanged", "PosLabel", "PosBranch", _
                 "PosPipe", "PosSection"
                 'This does a varible transferrence change when a new position path is selected for the group TRV transferrence
-                Dim bol1 As Boolean
-                Dim bol2 As Boolean
-                Dim bol3 As Boolean
-                Dim hyTextVar1 As InternalTextVariable
-                Dim hyTextVar2 As InternalTextVariable
-                Dim hyTextVar3 As InternalTextVariable
-                Dim hyRealVar4 As InternalRealVariable
-                hyTextVar1 = mobjContainer.FindVariable("PosLabel").Variable()
+                Dim boolHasLabel As Boolean
+                Dim boolHasBranch As Boolean
+                Dim boolHasPipe As Boolean
+                Dim itvPosLabel As InternalTextVariable
+                Dim itvPosBranch As InternalTextVariable
+                Dim itvPosPipe As InternalTextVariable
+                Dim irvPosSection As InternalRealVariable
+                itvPosLabel = mobjContainer.FindVariable("PosLabel").Variable()
                 ' Each flag requires all earlier ones. Label, branch and pipe must be non-empty,
                 ' the section must be greater than 0, and the server must be ready.
-                bol1 = (Len(hyTextVar1.Value) > 0)
-                hyTextVar2 = mobjContainer.FindVariable("PosBranch").Variable()
-                bol2 = (bol1 And (Len(hyTextVar2.Value) > 0))
-                hyTextVar3 = mobjContainer.FindVariable("PosPipe").Variable()
-                bol3 = (bol2 And (Len(hyTextVar3.Value) > 0))
-                hyRealVar4 = mobjContainer.FindVariable("PosSection").Variable()
-                If ((bol3) And (hyRealVar4.Value > 0) And (mirvIsReady.Value > 0)) Then
+                boolHasLabel = (Len(itvPosLabel.Value) > 0)
+                itvPosBranch = mobjContainer.FindVariable("PosBranch").Variable()
+                boolHasBranch = (boolHasLabel And (Len(itvPosBranch.Value) > 0))
+                itvPosPipe = mobjContainer.FindVariable("PosPipe").Variable()
+                boolHasPipe = (boolHasBranch And (Len(itvPosPipe.Value) > 0))
+                irvPosSection = mobjContainer.FindVariable("PosSection").Variable()
+                If ((boolHasPipe) And (irvPosSection.Value > 0) And (mirvIsReady.Value > 0)) Then
                     mirvIsNewPositionReady.Value = 1
                 Else
                     mirvIsNewPositionReady.Value = 0

@@ -41,7 +41,7 @@ Partial Public Class OLGA
         Dim intDervVar As Integer
         Dim intSourceIndex As Integer
         Dim intBoundaryIndex As Integer
-        Dim intOstem As Integer
+        Dim intInletOutlet As Integer
         Dim strSourceNodeTags() As String
         Dim strTagList() As String
         Dim dblConnCB() As Double
@@ -69,8 +69,8 @@ Partial Public Class OLGA
 
         intBoundaryIndex = 0
 
-        For intOstem = 0 To 1
-            If intOstem = 0 Then
+        For intInletOutlet = 0 To 1
+            If intInletOutlet = 0 Then
                 ' First The Inlets
                 strTagList = mitfvOLGAInletTags.Values
                 dblConnCB = mirfvInletBoundaryCB.Values
@@ -87,7 +87,7 @@ Partial Public Class OLGA
                 ' and Update_HYSYS_Inlet_P_Outlet_MassFlow_From_OLGA use the same test and the
                 ' same inlets-then-outlets order, so boundary and source indices line up across
                 ' all three.
-                If (intOstem = 0 And dblConnCB(intSourceIndex) = 1) Or (intOstem = 1 And dblConnCB(intSourceIndex) <> 1) Then
+                If (intInletOutlet = 0 And dblConnCB(intSourceIndex) = 1) Or (intInletOutlet = 1 And dblConnCB(intSourceIndex) <> 1) Then
                     strSourceNodeTags(intBoundaryIndex) = strTag & " NODE"
                     IntDerivitives(intBoundaryIndex) = 3
                 Else
@@ -236,7 +236,7 @@ ErrHandler:
         '....................................................................
         '@:DESCRIPTION: Converts the signs of incoming OLGA Values
 
-        Dim intOstem As Integer
+        Dim intInletOutlet As Integer
         Dim intConnCB As Integer
         Dim intBCount, intSCount As Short
         Dim dblConnCB() As Double
@@ -259,8 +259,8 @@ ErrHandler:
             SourceMassFlows = mirfvSourceMassFlows.Values
             SourceDerivitives = mirfvSourceDerivs.Values
         End If
-        For intOstem = 0 To 1
-            If intOstem = 0 Then
+        For intInletOutlet = 0 To 1
+            If intInletOutlet = 0 Then
                 ' Do the Inlet Derivitives
                 dblConnCB = mirfvInletBoundaryCB.Values
                 objStreams = miofvHYSYSInlets.Objects
@@ -273,9 +273,9 @@ ErrHandler:
                 If objStreams(intConnCB) Is Nothing Then Continue For
                 ' Inlet boundaries keep their sign; only the counter moves so later boundaries
                 ' keep their slot.
-                If intOstem = 0 And dblConnCB(intConnCB) = 1 Then
+                If intInletOutlet = 0 And dblConnCB(intConnCB) = 1 Then
                     intBCount = intBCount + 1
-                ElseIf intOstem = 1 And dblConnCB(intConnCB) <> 1 Then
+                ElseIf intInletOutlet = 1 And dblConnCB(intConnCB) <> 1 Then
 
                     ' Flip the Sign of the Flows and the Derivitives
                     If mirfvOutletFlowSwitch.Values(intConnCB) = 1 Then
@@ -287,7 +287,7 @@ ErrHandler:
                         BoundaryDerivitives(2, intBCount) = BoundaryDerivitives(2, intBCount) * -1
                     End If
                     intBCount = intBCount + 1
-                ElseIf intOstem = 1 And dblConnCB(intConnCB) = 1 Then
+                ElseIf intInletOutlet = 1 And dblConnCB(intConnCB) = 1 Then
                     'Flip the Sign of the Flows and Derivitives
                     SourceMassFlows(0, intSCount) = SourceMassFlows(0, intSCount) * -1
                     SourceMassFlows(1, intSCount) = SourceMassFlows(1, intSCount) * -1
@@ -369,7 +369,7 @@ ErrHandler:
         '@:DESCRIPTION: Updates HYSYS Inlet Pressures and HYSYS OutLet FLows
         '               from info given by OLGA
         Dim intSeq As Integer
-        Dim intOstem As Integer
+        Dim intInletOutlet As Integer
         Dim dblMassFlow As Double
         Dim streamHysys As ProcessStream
         Dim dblConnCB() As Double
@@ -382,8 +382,8 @@ ErrHandler:
         On Error GoTo ErrHandler
         intFlowsSource = 0
         intFlowsSourceD = 0
-        For intOstem = 0 To 1
-            If intOstem = 0 Then
+        For intInletOutlet = 0 To 1
+            If intInletOutlet = 0 Then
                 'Updates the Boundary and Source Pressures for HYSYS from OLGA Model
                 ObjPtr = miofvHYSYSInlets.Objects
                 dblConnCB = mirfvInletBoundaryCB.Values
@@ -395,7 +395,7 @@ ErrHandler:
                 If ObjPtr(intSeq) Is Nothing Then GoTo Next_Cell
                 streamHysys = ObjPtr(intSeq)
 
-                If (intOstem = 0 And dblConnCB(intSeq) = 1) Or (intOstem = 1 And dblConnCB(intSeq) <> 1) Then
+                If (intInletOutlet = 0 And dblConnCB(intSeq) = 1) Or (intInletOutlet = 1 And dblConnCB(intSeq) <> 1) Then
                     'Update Boundary Mass Flows from OLGA
                     If mdblHysysDT = mirvOlgaRunInterval.Value Then
                         mdblEstBFlows(0, intFlowsSource) = mirfvBoundaryMassFlows.Values(OLGAphase_enum.olgaGas, intFlowsSource)
