@@ -16,7 +16,6 @@ Namespace OLGAPipeline
         Private Function UpdateProfiles() As Boolean
 
             Dim myProfVar As OLGAVariables.typOlgaVarInfo
-            Dim theCompArray(0) As Integer
             Dim ZeroArray(0) As Double
             Dim DoubleArray(0) As Double
             Dim ProfTag As String

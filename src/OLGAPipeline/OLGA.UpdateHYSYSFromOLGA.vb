@@ -12,7 +12,6 @@ Partial Public Class OLGA
     Private Sub Update_HYSYS_Outlet_P_T_MoleFlow_MoleFrac_From_OLGA()
         'Parameters:
         Dim i As Short
-        Dim iPhaseType As Short
         Dim iStreamType As Short 'Outlet stream or Inlet stream
         Dim iBoundsIndx As Short
         Dim iDrillFluidIndx As Short
@@ -25,28 +24,18 @@ Partial Public Class OLGA
         Dim dblOLGAOutletMoleFracs() As Double
         Dim dblOLGAOutletMudMoleFracs() As Double
         Dim dblOLGAOutletT As Double
-        Dim dblOLGAOutletPress As Double
-        Dim dblOLGAOutletGasMoleFlow As Double
-        Dim dblOLGAOutletOilMoleFlow As Double
-        Dim dblOLGAOutletWaterMoleFlow As Double
-        Dim dblOLGAOutletMudMassFlow As Double
         'Unit Process Variables:
         Dim objStream As HYSYS.ProcessStream
         Dim dblOLGAOutletMolarFlow As Double
         Dim vObjStrms() As Object
         Dim vBCSS() As Double
-        Dim dblOLGAOutletGasMassFlow As Double
-        Dim dblOLGAOutletOilMassFlow As Double
-        Dim dblOLGAOutletWaterMassFlow As Double
         Dim dblSumOutletPhaseFlows As Double
         Dim dblEstBGasF As Double
         Dim dblEstBOilF As Double
         Dim dblEstBWaterF As Double
         Dim dblEstBMudF As Double
-        Dim dblEstBTempF As Double
         Dim dblOutletPhaseFlows() As Double
         Dim vObjStrmsBC As Collections.Generic.List(Of Object)
-        Dim iUbnd As Short
         Dim strTrace As String
 
         ' Any runtime error stops the remaining streams and is reported with the method name.
@@ -222,9 +211,6 @@ MethodError:
         Dim iDrillFluidIndx As Short
         Dim iImaginaryIndx As Short
         'Thermo Variables:
-        Dim dblOutletGasMassFrac As Double
-        Dim dblOutletOilMassFrac As Double
-        Dim dblOutletWaterMassFrac As Double
         Dim objFluidTo As HYSYS.Fluid
         ' One element per component, as the stream's own arrays hold.
         Dim dblOutletComponantMoleFrac() As Double = New Double(CInt(mirfvComponentCount.Value) - 1) {}
@@ -239,7 +225,6 @@ MethodError:
         ' reads index 0.
         Dim iCountImaginary As Short = -1
         Dim iCountBoundary As Short = -1
-        Dim iCountAll As Short
         Dim dblEstBGasF As Double
         Dim dblEstBOilF As Double
         Dim dblEstBWaterF As Double
@@ -250,7 +235,6 @@ MethodError:
         Dim dblDeltaP As Double
         Dim blnMoveOn As Boolean
         Dim blnBoundaryTag As Boolean
-        Dim i3 As Short
         Dim strTrace As String
         Dim i2 As Short
 

@@ -31,9 +31,7 @@ Partial Public Class OLGA
         Dim fso As Scripting.FileSystemObject
         Dim strIsValid As String
         Dim strFilePath As String
-        Dim strDefExt As String
         Dim strTypedPath As String
-        Dim selection As Boolean
 
 
         ' Any runtime error in any case jumps to ErrHandler, which reports it and skips the

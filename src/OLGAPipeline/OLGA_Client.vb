@@ -146,7 +146,6 @@ Friend Class OLGA_Client
     Private ZZVOL_INDEX As Integer = 0
     Private ZZBOU_INDEX As Integer = 0
     Dim opc_object As New AspenOPCClient
-    Dim new_url = Nothing
     Dim opc_server As URL
     Private list_tag As New List(Of TagInfo)
     Private tag_name As New List(Of String)
