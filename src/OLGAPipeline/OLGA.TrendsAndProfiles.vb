@@ -283,7 +283,7 @@ ErrorTrap:
         strVarTags(intRow) = typVarInfo.varTag
         dblTypeEnums(intRow) = typVarInfo.type
         ' The unit from the variable info is replaced by the unit OLGA reports for position.tag.
-        strUnits(intRow) = mobjOlgaClient.GetUnitTable(CStr(mitfvTRPositions.Values(intRow) & "." & strVarTags(intRow)))
+        strUnits(intRow) = mobjOlgaClient.GetUnitTable(mitfvTRPositions.Values(intRow) & "." & strVarTags(intRow))
         If dblTypeEnums(intRow) = 15 Then
           strPositions(intRow) = ""
         End If
@@ -609,7 +609,7 @@ ErrorTrap:
           .TitleData = Convert.ToString(mitfvPRBranches.Values(intRow))
           .SetAxisLabelData(HYSYS.HAxisType_enum.hatYAxis, typVarInfo.varTag & " " & strComponent & " " & typVarInfo.unit)
         End With
-        mitvYDataName.Value = CStr(mitfvPRBranches.Values(intRow) & "  " & typVarInfo.varTag & strComponent & " " & typVarInfo.unit)
+        mitvYDataName.Value = mitfvPRBranches.Values(intRow) & "  " & typVarInfo.varTag & strComponent & " " & typVarInfo.unit
         Exit Sub
 ErrorTrap:
         ReportError("METHOD -- UpdatePlot: " & Err.Description)

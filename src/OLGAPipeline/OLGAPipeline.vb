@@ -189,7 +189,7 @@ Partial Public Class OLGA
 
             Case "HYSYSControllers"
                 Dim strHoldName As String
-                strHoldName = CStr(Wrapper.NewStringValue)
+                strHoldName = Wrapper.NewStringValue
                 Dim strErrorString As String
 
                 ' objOp must still be Nothing here for the check below to work. Resume Next turns
@@ -540,7 +540,7 @@ Partial Public Class OLGA
                     ' An unchanged label is refused. A new one must appear as a LABEL in the well
                     ' definitions held in mitfvWellDefinitionStrings.
                     If Not (Wrapper.NewStringValue = mitfvWellResevoirLABELs.Values(Wrapper.Index1)) Then
-                        strLabel = CStr(Wrapper.NewStringValue)
+                        strLabel = Wrapper.NewStringValue
                         If Not (Find_OLGA_Keywords(Me.mitfvWellDefinitionStrings, "LABEL", strLabel, "", "") = True) Then
                             strErrorString = "WELL LABEL= " & strLabel & ", does not exist in the OLGA input file!"
                             MsgBox(strErrorString)
@@ -733,15 +733,15 @@ Partial Public Class OLGA
                 Exit Function
 
             Case "olgaHost"
-                lastOlgaHostName = CStr(mitvOlgaHost.Value)
+                lastOlgaHostName = mitvOlgaHost.Value
                 Exit Function
 
             Case "InputFile"
-                mstrTemp = CStr(mitvOlgaInputFile.Value)
+                mstrTemp = mitvOlgaInputFile.Value
                 Exit Function
 
             Case "SnapshotFile"
-                mstrTemp = CStr(mitvOlgaSnapshotFile.Value)
+                mstrTemp = mitvOlgaSnapshotFile.Value
                 Exit Function
 
             Case "bFlowSwitch"

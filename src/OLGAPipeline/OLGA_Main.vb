@@ -81,7 +81,7 @@ Partial Public Class OLGA
 
             End If
             For intSourceIndex = 0 To UBound(strTagList)
-                strTag = CStr(strTagList(intSourceIndex))
+                strTag = strTagList(intSourceIndex)
                 ' A connection is an OLGA NODE (boundary) when it is an inlet flagged 1 or an
                 ' outlet not flagged 1; every other connection is a SOURCE. ConvertFlowsForSign
                 ' and Update_HYSYS_Inlet_P_Outlet_MassFlow_From_OLGA use the same test and the
