@@ -95,7 +95,7 @@ Partial Public Class OLGA
             lintIndex = lintIndex + mintBoundaryCount
             lintIndex = lintIndex + mintBoundaryCount
 
-            If (mirvControlOn.Value = 1) Then
+            If (mirvControlOn.Value = ControlState_enum.On) Then
                 mintControlCount = UBound(mitfvControllers.Values) + 1
                 lintIndex = lintIndex + mintControlCount
             Else
@@ -372,7 +372,7 @@ Partial Public Class OLGA
                 Next
             Next
 
-            If (mirvControlOn.Value = 1) Then
+            If (mirvControlOn.Value = ControlState_enum.On) Then
                 If mintControlCount > 0 Then
                     ' mintSPtIDs records the head index of each controller's output entry. A
                     ' controller that is not found or has the wrong type leaves its slot unset.

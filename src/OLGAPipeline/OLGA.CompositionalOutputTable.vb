@@ -216,7 +216,7 @@ Partial Public Class OLGA
                             Dim uvString As String
 
                             ' Type 2 selects GTWMUD, and any other type selects GTOMUD.
-                            If mDrillingFluidType = 2 Then uvString = "GTWMUD" Else uvString = "GTOMUD"
+                            If mDrillingFluidType = DrillingFluidTypeEnum.WATER Then uvString = "GTWMUD" Else uvString = "GTOMUD"
 
                             strTitle = strTitle & " " & uvString & " "
                             strUnits = "kg/s"
@@ -292,7 +292,7 @@ Partial Public Class OLGA
 
         ' Controller rows come last and are added only while control is switched on. When it is
         ' off, the slots reserved for them in arrTag stay Nothing.
-        If mirvControlOn.Value = 1 And mintControlCount > 0 Then
+        If mirvControlOn.Value = ControlState_enum.On And mintControlCount > 0 Then
             Dim strTags() As String
             Dim RecordName1 As String
             strTags = Me.mitfvOLGAControlTags.Values

@@ -181,7 +181,7 @@ Namespace OLGAPipeline
             End If
 
             'Determine powerlaw DRILLINGFLUID type
-            mDrillingFluidType = 0
+            mDrillingFluidType = DrillingFluidTypeEnum.None
             For i = 0 To UBound(mKeywordData)
                 If InStr(mKeywordData(i).Keyword, "DRILLINGFLUID") <> 0 Then
                     keyi = GetKeyBySearch(mKeywordData(i), "TYPE")

@@ -48,7 +48,7 @@ Partial Public Class OLGA
         mboolTRIsDirty = True
         mboolPRIsDirty = True
 
-        mirvIsConnected.Value = 0
+        mirvIsConnected.Value = ConnectionState_enum.Disconnected
         mirvIsReady.Value = 0
         mirvCanLoadFile.Value = 0
         mirvIsNewPositionReady.Value = 0
@@ -102,7 +102,7 @@ MakeBackupPath:
 
             mirvOlgaRunInterval.Value = mobjContainer.SimulationCase.Solver.Integrator.StepSize
             mirvOlgaSimTime.Value = 0
-            mirvControlOn.Value = 0
+            mirvControlOn.Value = ControlState_enum.Off
             mirvControlIndex.Value = 0
 
             mintInletCount = 0

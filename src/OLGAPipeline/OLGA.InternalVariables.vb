@@ -444,7 +444,7 @@ ADDERROR:
         ' An upper bound below 0 means no controllers remain. Switching ControllersOn to 0 stops
         ' control from being left enabled with nothing to drive.
         If UBound(mitfvControllers.Values) < 0 Then
-            mirvControlOn.Value = 0
+            mirvControlOn.Value = ControlState_enum.Off
         End If
         Exit Sub
 REMOVEERROR:

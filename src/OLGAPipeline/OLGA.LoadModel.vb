@@ -300,7 +300,7 @@ ErrorHandler:
         ElseIf mitvOlgaModelPath.Value = "" Then
             mitvStatusMessage.Value = "Unknown OLGA Model Path"
             mirvStatusColour.Value = 42
-        ElseIf mirvControlOn.Value = 1 Then
+        ElseIf mirvControlOn.Value = ControlState_enum.On Then
             ' ===== CHECK THAT CONTROLLERS ARE DEFINED PROPERLY
             Dim jj As Int16
             Dim iEmptyNameFound As Boolean

@@ -266,7 +266,7 @@ Partial Public Class OLGA
             ' Controller rows are added only when control is switched on (value exactly 1) and at
             ' least one controller exists. The first mintControlCount control tags are used, each
             ' with an empty unit.
-            If (mirvControlOn.Value = 1) And mintControlCount > 0 Then
+            If (mirvControlOn.Value = ControlState_enum.On) And mintControlCount > 0 Then
 
                 Dim controllername() As String
                 controllername = mitfvOLGAControlTags.Values

@@ -393,7 +393,7 @@ ErrHand:
             On Error GoTo ErrHand
 
             menumOlgaStatus = OlgaStatus_enum.ServerNotStarted
-            mirvIsConnected.Value = 0
+            mirvIsConnected.Value = ConnectionState_enum.Disconnected
             mirvIsOLGAInputFileLoaded.Value = 0
             mirvCanLoadFile.Value = 0
             mirvIsNewPositionReady.Value = 0

@@ -129,7 +129,7 @@ Partial Public Class OLGA
                             ' below from the mud fluid. With 10 kg/s water and 4 kg/s mud, the
                             ' base fluid gets 6 and the mud fluid 4.
                             If objFluidFromMud IsNot Nothing Then
-                                If mDrillingFluidType = 2 Then
+                                If mDrillingFluidType = DrillingFluidTypeEnum.WATER Then
                                     dblEstBWaterF = dblEstBWaterF - dblEstBMudF
                                 Else
                                     dblEstBOilF = dblEstBOilF - dblEstBMudF

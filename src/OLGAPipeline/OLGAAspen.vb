@@ -353,7 +353,7 @@ Partial Public Class OLGA
                         'Sets OLGA Status to 1, OLGA Server is started.
                         menumOlgaStatus = OlgaStatus_enum.ServerStarted
                         'ServerStarted() represents the server has started
-                        mirvIsConnected.Value = 1.0#
+                        mirvIsConnected.Value = ConnectionState_enum.Connected
                         ' Loading an input file is enabled only after a successful connect.
                         mirvCanLoadFile.Value = 1.0#
                     End If

@@ -89,7 +89,7 @@ Partial Public Class OLGA
                 Next object_index
             Next iOutletMode
 
-            If mirvControlOn.Value = 1 And mintControlCount > 0 Then
+            If mirvControlOn.Value = ControlState_enum.On And mintControlCount > 0 Then
                 arrControlTagList = mitfvOLGAControlTags.Values
 
                 For control_index = 0 To mintControlCount - 1
@@ -162,7 +162,7 @@ Partial Public Class OLGA
                             ' Drilling fluid type 2 selects GTWMUD, and any other type selects
                             ' GTOMUD.
                             If DrillingFluidInUse Then
-                                If mDrillingFluidType = 2 Then 'WBM
+                                If mDrillingFluidType = DrillingFluidTypeEnum.WATER Then 'WBM
                                     ParameterList.Add(tag + ".GTWMUD")
                                 Else
                                     ParameterList.Add(tag + ".GTOMUD")
@@ -203,7 +203,7 @@ Partial Public Class OLGA
             Next iOutletMode
 
 
-            If mirvControlOn.Value = 1 And mintControlCount > 0 Then
+            If mirvControlOn.Value = ControlState_enum.On And mintControlCount > 0 Then
 
                 arrControlTagList = mitfvOLGAControlTags.Values
 
@@ -294,7 +294,7 @@ Partial Public Class OLGA
 
         ' With control off the count is forced to 0, so controllers take no rows, slots or
         ' variables.
-        If mirvControlOn.Value = 1 Then
+        If mirvControlOn.Value = ControlState_enum.On Then
             mintControlCount = UBound(mitfvControllers.Values) + 1
             num_input_var = num_input_var + mintControlCount
         Else
@@ -509,7 +509,7 @@ Partial Public Class OLGA
 
 
         'Controller Classifications    ( Numerical Setpoints )
-        If mirvControlOn.Value = 1 Then
+        If mirvControlOn.Value = ControlState_enum.On Then
 
             ' With no controllers the array is left unchanged and the loop below does not run.
             If mintControlCount > 0 Then ReDim mintSPtIDs(mintControlCount - 1)

@@ -180,7 +180,7 @@ ErrHandler:
 
                 ' Percent conversion runs before the sign flip. Both edit lvarInpData in place, so
                 ' the dictionary below is built from the adjusted values.
-                If mirvControlOn.Value = 1 Then ConvertPercentsToFractions(lvarInpData)
+                If mirvControlOn.Value = ControlState_enum.On Then ConvertPercentsToFractions(lvarInpData)
                 ConvertFlowsToBeSentToSourcesForSign(lvarInpData)
 
 
