@@ -351,7 +351,7 @@ ErrHand:
 
         End Sub
 
-        Private Sub Class_Initialize_Renamed()
+        Private Sub Class_Initialize()
 
             ' The Parent link lets the client call back into this unit. This runs last in New,
             ' after the collections exist.
@@ -376,7 +376,7 @@ ErrHand:
             mdblLastBFlows = New Double(-1, -1) {}
             mdblEstBFlows = New Double(-1, -1) {}
             connectionAttempt = 0
-            Class_Initialize_Renamed()
+            Class_Initialize()
         End Sub
 
         ''' <summary>
